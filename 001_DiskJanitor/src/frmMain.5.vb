@@ -42,16 +42,16 @@ Partial Public Class frmMain
             Case rbOrderOldest.Checked
                 iCol = 3
                 vSortOrder = SortOrder.Ascending
-                vSortType = clsListViewSorter.SortTypeEnum.DateTime
+                vSortType = clsListViewSorter.SortTypeEnum.DateCol
             Case rbOrderBiggest.Checked
 
                 iCol = 2
                 vSortOrder = SortOrder.Descending
-                vSortType = clsListViewSorter.SortTypeEnum.FileSize
+                vSortType = clsListViewSorter.SortTypeEnum.FileSizeCol
             Case rbOrderSmallest.Checked
                 iCol = 2
                 vSortOrder = SortOrder.Ascending
-                vSortType = clsListViewSorter.SortTypeEnum.FileSize
+                vSortType = clsListViewSorter.SortTypeEnum.FileSizeCol
             Case Else
                 'nevermind
         End Select

@@ -21,7 +21,7 @@ Module modMain
         gApp.strTaskname = "DiskJanitor AUTO"
         gApp.clsProdkey = New clsProductKey
         With gApp.clsProdkey
-            .UsesMethod = clsProductKey.UseMethods.OncePerRun
+            .UsesMethod = clsProductKey.UseMethods.Uses
             .numUsesMax = -1
             .numUsesWarn = -1
             .strKeyBase = "200306"
