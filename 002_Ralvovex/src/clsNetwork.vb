@@ -132,7 +132,7 @@ Public Class clsNetwork
 
             ReDim sGet_Shares(entriesRead - 1)
             For intLoop = 0 To entriesRead - 1
-                tmpPtr = New IntPtr(retPtr.ToInt32() + intTypeLen * _
+                tmpPtr = New IntPtr(retPtr.ToInt64() + intTypeLen * _
                                   intLoop)
 
                 ' This is how you increment the pointer.

@@ -133,7 +133,6 @@ Public Class clsRegControl
 
         Dim strValue As String = Nothing
         Dim rkForm As RegistryKey
-        Dim strData() As String
 
         If Not (TypeOf ctlThis Is Form OrElse IsStored(ctlThis)) Then Exit Sub
 
@@ -167,11 +166,14 @@ Public Class clsRegControl
         ' A value that doesn't convert leaves the control as it is.
         Try
             If TypeOf ctlThis Is Form Then
-                strData = Split(strValue, "|")
-                With DirectCast(ctlThis, Form)
-                    If IsNumeric(strData(0)) AndAlso CInt(strData(0)) <> FormWindowState.Minimized Then .WindowState = CInt(strData(0))
-                    If strData.Length = 3 Then .Size = New Size(CInt(strData(1)), CInt(strData(2)))
-                End With
+                ' A form that hasn't loaded yet is still scaled to its font when it loads. The
+                ' stored size was taken after that scaling, so it is applied once the form loads.
+                Dim frm As Form = DirectCast(ctlThis, Form)
+                If frm.IsHandleCreated Then
+                    FormStateLoad(frm, strValue)
+                Else
+                    AddHandler frm.Load, Sub() FormStateLoad(frm, strValue)
+                End If
             ElseIf TypeOf ctlThis Is CheckBox Then
                 If strValue = "" Then strValue = "0"
                 DirectCast(ctlThis, CheckBox).CheckState = CInt(strValue)
@@ -184,6 +186,15 @@ Public Class clsRegControl
         Catch ex As Exception
         End Try
 
+    End Sub
+
+    Private Sub FormStateLoad(ByVal frm As Form, ByVal strValue As String)
+        Dim strData() As String = Split(strValue, "|")
+        Try
+            If IsNumeric(strData(0)) AndAlso CInt(strData(0)) <> FormWindowState.Minimized Then frm.WindowState = CInt(strData(0))
+            If strData.Length = 3 Then frm.Size = New Size(CInt(strData(1)), CInt(strData(2)))
+        Catch ex As Exception
+        End Try
     End Sub
 
 #End Region

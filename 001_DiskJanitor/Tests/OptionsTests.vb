@@ -1,0 +1,123 @@
+Imports Ralvovex
+
+Public Class OptionsTests
+    Inherits AppTest
+
+    <Test> Public Sub OptionsShowTheStoredValuesAndSaveCancelsNothing()
+        FirstStart()
+        WithOptions(NewMainForm, Sub(opt)
+                                     Assert.That(opt.txtMoveToFolder.Text, Iz.EqualTo("C:\Disk Janitor Files"))
+                                     Assert.That(opt.rbDelMove.Checked And opt.chkLogToFile.Checked And Not opt.chkSendMail.Checked, Iz.True)
+                                     opt.txtEmailTo.Text = "ops@mail.example"
+                                     opt.rbDelNow.Checked = True
+                                     Click(opt, "Save")
+                                 End Sub)
+        WithOptions(NewMainForm, Sub(opt)
+                                     opt.txtEmailTo.Text = "cancelled@mail.example"
+                                     Click(opt, "Cancel")
+                                 End Sub)
+        Dim strShown As String = Nothing
+
+        Dim frm As frmMain = NewMainForm()
+        Answering(Sub() frm.btnOptions.PerformClick(), Sub(f)
+                                                           Dim opt As frmOptions = DirectCast(f, frmOptions)
+                                                           strShown = opt.txtEmailTo.Text & " " & opt.rbDelNow.Checked & " " & opt.rbDelMove.Checked
+                                                           Click(opt, "Cancel")
+                                                       End Sub)
+
+        Assert.That(strShown, Iz.EqualTo("ops@mail.example True False"))
+    End Sub
+
+    <Test> Public Sub DefaultsAskFirstAndResetOnlyOnYes()
+        FirstStart()
+        Dim strAfterNo As String = Nothing, strAfterYes As String = Nothing
+        Dim seen As List(Of String) = WithOptions(NewMainForm,
+            Sub(opt)
+                opt.txtMoveToFolder.Text = "/srv/keep"
+                opt.btnDefaults.PerformClick()
+                strAfterNo = opt.txtMoveToFolder.Text
+                opt.btnDefaults.PerformClick()
+                strAfterYes = opt.txtMoveToFolder.Text
+                Click(opt, "Cancel")
+            End Sub,
+            Sub(f) Click(f, "No"),
+            Sub(f) Click(f, "Yes"))
+
+        Assert.That(seen(1), Iz.EqualTo("Defaults: Are you sure?"))
+        Assert.That(strAfterNo, Iz.EqualTo("/srv/keep"))
+        Assert.That(strAfterYes, Iz.EqualTo("C:\Disk Janitor Files"))
+    End Sub
+
+    <Test> Public Sub SettingsScopeUserIsKeptAndPicksTheUserHive()
+        FirstStart()
+        WithOptions(NewMainForm, Sub(opt)
+                                     opt.rbSettingsUser.Checked = True
+                                     Click(opt, "Save")
+                                 End Sub)
+
+        Assert.That(Setting("Machine Settings", clsRegControl.ForceMainKey.LocalMachine), Iz.EqualTo("False"))
+        Assert.That(gApp.clsAppSettings.udForceMainKey, Iz.EqualTo(clsRegControl.ForceMainKey.CurrentUser))
+        Dim bUser As Boolean
+        WithOptions(NewMainForm, Sub(opt)
+                                     bUser = opt.rbSettingsUser.Checked And Not opt.rbSettingsMachine.Checked
+                                     Click(opt, "Cancel")
+                                 End Sub)
+        Assert.That(bUser, Iz.True)
+    End Sub
+
+    <Test> Public Sub SmtpAuthenticationComesBackOnlyOnOK()
+        FirstStart()
+        Dim strBefore As String = Nothing, strAfterCancel As String = Nothing, strAfterOK As String = Nothing
+        WithOptions(NewMainForm,
+            Sub(opt)
+                strBefore = opt.chkSmtpAuth.Checked & " " & opt.txtSmtpUser.Text
+                opt.btnAuth.PerformClick()
+                strAfterCancel = opt.chkSmtpAuth.Checked & " " & opt.txtSmtpUser.Text
+                opt.btnAuth.PerformClick()
+                strAfterOK = opt.chkSmtpAuth.Checked & " " & opt.txtSmtpUser.Text & " " & opt.txtSmtpPassword.Text
+                Click(opt, "Cancel")
+            End Sub,
+            Sub(f)
+                Dim auth As frmSmtpAuth = DirectCast(f, frmSmtpAuth)
+                auth.chkSmtpAuth.Checked = True
+                auth.txtSmtpUser.Text = "ignored"
+                Click(auth, "Cancel")
+            End Sub,
+            Sub(f)
+                Dim auth As frmSmtpAuth = DirectCast(f, frmSmtpAuth)
+                Assert.That(auth.txtSmtpPassword.PasswordChar, Iz.Not.EqualTo(Chr(0)))
+                auth.chkSmtpAuth.Checked = True
+                auth.txtSmtpUser.Text = "mailer"
+                auth.txtSmtpPassword.Text = "secret"
+                Click(auth, "OK")
+            End Sub)
+
+        Assert.That(strAfterCancel, Iz.EqualTo(strBefore))
+        Assert.That(strAfterOK, Iz.EqualTo("True mailer secret"))
+    End Sub
+
+    <Test> Public Sub BrowseButtonsTakeTheChosenFolderOnlyOnOK()
+        FirstStart()
+        Dim strDir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "browse")
+        Directory.CreateDirectory(strDir)
+        Dim arrResults() As String = Nothing
+        WithOptions(NewMainForm,
+            Sub(opt)
+                opt.txtMoveToFolder.Text = strDir
+                opt.txtLogFile.Text = strDir
+                opt.btnBrowseMoveToFolder.PerformClick()
+                opt.txtLogFile.Text = "unchanged"
+                opt.btnBrowseLogFile.PerformClick()
+                arrResults = {opt.txtMoveToFolder.Text, opt.txtLogFile.Text}
+                Click(opt, "Cancel")
+            End Sub,
+            Sub(f)
+                Pump(1000)
+                Click(f, "OK")
+            End Sub,
+            Sub(f) Click(f, "Cancel"))
+
+        Assert.That(arrResults, Iz.EqualTo({strDir, "unchanged"}))
+    End Sub
+
+End Class
