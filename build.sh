@@ -3,7 +3,7 @@
 set -e
 cd "$(dirname "$0")"
 NEED=""
-for PKG in mono-complete xvfb xauth python3-aiosmtpd gcc; do
+for PKG in mono-complete xvfb xauth python3 gcc; do
     dpkg -s "$PKG" >/dev/null 2>&1 || NEED="$NEED $PKG"
 done
 if [ -n "$NEED" ]; then

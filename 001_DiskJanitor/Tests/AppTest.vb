@@ -69,6 +69,46 @@ Public MustInherit Class AppTest
         Return Answering(Sub() frm.mnuToolsOptions.PerformClick(), handlers.ToArray())
     End Function
 
+    ''' <summary>
+    ''' A new empty folder for the test's files.
+    ''' </summary>
+    Protected Function NewFolder() As String
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "dj-" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(strDir)
+        Return strDir
+    End Function
+
+    ''' <summary>
+    ''' Writes a file of intBytes bytes, last written intDaysOld days ago.
+    ''' </summary>
+    Protected Function MakeFile(ByVal strPath As String, ByVal intBytes As Integer, Optional ByVal intDaysOld As Integer = 0) As String
+        Directory.CreateDirectory(Path.GetDirectoryName(strPath))
+        File.WriteAllBytes(strPath, New Byte(intBytes - 1) {})
+        File.SetLastWriteTime(strPath, Date.Now.AddDays(-intDaysOld))
+        Return strPath
+    End Function
+
+    Protected Function Results(ByVal frm As frmMain) As ListView
+        Return DirectCast(Named(frm, "lstvwResults"), ListView)
+    End Function
+
+    ''' <summary>
+    ''' Searches strFolders with the pattern, as the Search button does.
+    ''' </summary>
+    Protected Sub Search(ByVal frm As frmMain, ByVal strFolders As String, Optional ByVal strPattern As String = "*.*")
+        frm.txtFolder.Text = strFolders
+        frm.txtSearchPattern.Text = strPattern
+        frm.SearchBegin()
+    End Sub
+
+    ''' <summary>
+    ''' Row texts "name|folder|size" in list order; a trailing * marks a checked row.
+    ''' </summary>
+    Protected Function Rows(ByVal frm As frmMain) As String()
+        Return Results(frm).Items.Cast(Of ListViewItem).Select(
+            Function(i) i.Text & "|" & i.SubItems(1).Text & "|" & i.SubItems(2).Text & If(i.Checked, "*", "")).ToArray()
+    End Function
+
     Protected Function Setting(ByVal strName As String, ByVal udHive As clsRegControl.ForceMainKey) As String
         Return New clsRegControl().SettingLoad(strName, Nothing, udHive)
     End Function

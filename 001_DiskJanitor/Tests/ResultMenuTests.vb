@@ -1,0 +1,103 @@
+''' <summary>
+''' The results' context menu, Help > Reference, the View and Browse buttons, drag and drop, and
+''' closing during a search. Explorer is a recorder here, first on the PATH.
+''' </summary>
+Public Class ResultMenuTests
+    Inherits AppTest
+
+    Private strRoot As String
+    Private strExplorerLog As String
+    Private strPath As String
+    Private frm As frmMain
+
+    <SetUp> Public Sub SearchOneFile()
+        FirstStart()
+        strRoot = NewFolder()
+        MakeFile(strRoot & "/a.log", 5)
+        strExplorerLog = Path.Combine(strRoot, "explorer.txt")
+        Dim strBin As String = Path.Combine(strRoot, "bin")
+        Directory.CreateDirectory(strBin)
+        File.WriteAllText(strBin & "/explorer.exe", "#!/bin/sh" & vbLf & "printf '%s\n' ""$*"" >> '" & strExplorerLog & "'" & vbLf)
+        Process.Start("chmod", "+x " & strBin & "/explorer.exe").WaitForExit()
+        strPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", strBin & ":" & strPath)
+        frm = NewMainForm()
+        Search(frm, strRoot, "a.log")
+        Results(frm).Items(0).Selected = True
+    End Sub
+
+    <TearDown> Public Sub RestorePath()
+        Environment.SetEnvironmentVariable("PATH", strPath)
+    End Sub
+
+    Private Function ExplorerCalls() As String()
+        For i As Integer = 1 To 50
+            If File.Exists(strExplorerLog) Then Exit For
+            Pump(100)
+        Next
+        Pump(200)
+        Return File.ReadAllLines(strExplorerLog)
+    End Function
+
+    <Test> Public Sub ExploreContainingFolderSelectsTheFile()
+        DirectCast(Member(frm, "_ctxtmnuResultsItemExplore"), MenuItem).PerformClick()
+        Assert.That(ExplorerCalls, Iz.EqualTo({"/select," & strRoot & "\a.log"}))
+    End Sub
+
+    <Test> Public Sub OptionsViewButtonsShowTheirFolders()
+        WithOptions(frm, Sub(opt)
+                             opt.txtLogFile.Text = "/srv/logs"
+                             opt.btnLogView.PerformClick()
+                             opt.txtMoveToFolder.Text = "/srv/moved files"
+                             opt.btnDelView.PerformClick()
+                             Click(opt, "Cancel")
+                         End Sub)
+        Assert.That(ExplorerCalls, Iz.EquivalentTo({"/srv/logs", "/srv/moved files"}))
+    End Sub
+
+    <Test> Public Sub OpenDoubleClickAndReferenceShowTheCodesMessages()
+        Dim seen As List(Of String) = Answering(Sub()
+                                                    DirectCast(Member(frm, "_ctxtmnuResultsItemOpen"), MenuItem).PerformClick()
+                                                    Run(frm, "lstvwResults_DoubleClick", Results(frm), EventArgs.Empty)
+                                                    frm.mnuHelpRef.PerformClick()
+                                                End Sub,
+                                                Sub(f) Click(f, "OK"), Sub(f) Click(f, "OK"), Sub(f) Click(f, "OK"))
+
+        Assert.That(seen, Iz.EqualTo({"Problem: Access denied", "Problem: Access denied",
+                                      "Reference Guide: Couldn't find '" & Path.GetDirectoryName(Application.ExecutablePath) & "\DiskJanitor Reference.mht'"}))
+    End Sub
+
+    <Test> Public Sub BrowseReplacesTheLastFolderAndDropTakesTheDroppedFolder()
+        Dim strHome As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+        Directory.CreateDirectory(strHome & "/browse")
+        frm.txtFolder.Text = "/srv/first;" & strHome & "/browse"
+        Answering(Sub() DirectCast(Named(frm, "btnBrowse"), Button).PerformClick(), Sub(f)
+                                                                                       Pump(1000)
+                                                                                       Click(f, "OK")
+                                                                                   End Sub)
+        Assert.That(frm.txtFolder.Text, Iz.EqualTo("/srv/first;" & strHome & "/browse"))
+
+        Dim data As New DataObject(DataFormats.FileDrop, New String() {strRoot})
+        Dim args As New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+        Run(frm, "frmMain_DragOver", frm, args)
+        Run(frm, "frmMain_DragDrop", frm, args)
+        Assert.That(args.Effect, Iz.EqualTo(DragDropEffects.Copy))
+        Assert.That(frm.txtFolder.Text, Iz.EqualTo(strRoot))
+    End Sub
+
+    ''' <summary>
+    ''' The window's Closing handler runs while the search goes on.
+    ''' </summary>
+    <Test> Public Sub ClosingDuringASearchStopsItAndSavesTheStates()
+        For i As Integer = 1 To 150
+            MakeFile(strRoot & "/d" & i & "/f.log", 1)
+        Next
+        Later(Sub() Run(frm, "fClosing", frm, New ComponentModel.CancelEventArgs))
+
+        Search(frm, strRoot & "/", "f.log")
+
+        Assert.That(Results(frm).Items.Count, Iz.LessThan(150))
+        Assert.That(ControlSetting("frmMain", "txtFolder"), Iz.EqualTo(strRoot & "/"))
+    End Sub
+
+End Class
