@@ -14,6 +14,6 @@ SMTP=$!
 trap 'kill $SMTP; rm -rf "$WORK"' EXIT
 sleep 1
 HOME="$WORK" MONO_REGISTRY_PATH="$WORK/registry" MONO_IOMAP=all TEST_MAILLOG="$WORK/mail.txt" \
-PATH="$PWD/stubs:$PATH" xvfb-run -a mono "$RUNNER" --noresult --work="$WORK" "$@" \
+PATH="$PWD/stubs:$PATH" xvfb-run -a mono "$RUNNER" --noresult --agents=1 --work="$WORK" "$@" \
     001_DiskJanitor/Tests/bin/Debug/net48/DiskJanitor.Tests.dll \
     002_Ralvovex/Tests/bin/Debug/net48/Ralvovex.Tests.dll

@@ -105,7 +105,7 @@ Public Class DeleteTests
         Assert.That(File.Exists(strRoot & "/a.log"), Iz.False)
         Assert.That(strLog, Does.Contain("b.log , 20 bytes , ").And.Contains(" ERROR:"))
         Assert.That(strLog, Does.Contain("LOGFILESENT=ops@mail.example").And.Not.Contains("LOGFILESENT ERROR"))
-        Dim strMail As String = Mails.Skip(intMailsBefore).Single
+        Dim strMail As String = Mails.Skip(intMailsBefore).Single(Function(m) m.Contains("ops@mail.example"))
         Assert.That(strMail, Does.Contain("Subject: DiskJanitor Log (" & Environment.MachineName & "\" & Environment.UserName & ") 30 bytes (2 files)"))
         Assert.That(strMail, Does.Contain("The following files have been deleted:").And.Contains("ops@mail.example"))
     End Sub
@@ -135,7 +135,7 @@ Public Class DeleteTests
         Delete(strLog)
 
         Assert.That(strLog, Does.Contain("E-mail supressed since no files deleted."))
-        Assert.That(Mails.Length, Iz.EqualTo(intMailsBefore))
+        Assert.That(Mails.Skip(intMailsBefore).Where(Function(m) m.Contains("DiskJanitor Log")), Iz.Empty)
     End Sub
 
     <Test> Public Sub OptionsTestSendsATestMessage()
@@ -150,7 +150,7 @@ Public Class DeleteTests
                     Sub(f)
                     End Sub)
 
-        Dim strMail As String = Mails.Skip(intMailsBefore).Single
+        Dim strMail As String = Mails.Skip(intMailsBefore).Single(Function(m) m.Contains("test@mail.example"))
         Assert.That(strMail, Does.Contain(" : TEST MESSAGE").And.Contains("Test Message").And.Contains("test@mail.example"))
     End Sub
 

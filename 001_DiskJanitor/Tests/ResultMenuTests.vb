@@ -6,42 +6,26 @@ Public Class ResultMenuTests
     Inherits AppTest
 
     Private strRoot As String
-    Private strExplorerLog As String
-    Private strPath As String
+    Private explorer As ExplorerRecorder
     Private frm As frmMain
 
     <SetUp> Public Sub SearchOneFile()
         FirstStart()
         strRoot = NewFolder()
         MakeFile(strRoot & "/a.log", 5)
-        strExplorerLog = Path.Combine(strRoot, "explorer.txt")
-        Dim strBin As String = Path.Combine(strRoot, "bin")
-        Directory.CreateDirectory(strBin)
-        File.WriteAllText(strBin & "/explorer.exe", "#!/bin/sh" & vbLf & "printf '%s\n' ""$*"" >> '" & strExplorerLog & "'" & vbLf)
-        Process.Start("chmod", "+x " & strBin & "/explorer.exe").WaitForExit()
-        strPath = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", strBin & ":" & strPath)
+        explorer = New ExplorerRecorder(strRoot)
         frm = NewMainForm()
         Search(frm, strRoot, "a.log")
         Results(frm).Items(0).Selected = True
     End Sub
 
     <TearDown> Public Sub RestorePath()
-        Environment.SetEnvironmentVariable("PATH", strPath)
+        explorer.Dispose()
     End Sub
-
-    Private Function ExplorerCalls() As String()
-        For i As Integer = 1 To 50
-            If File.Exists(strExplorerLog) Then Exit For
-            Pump(100)
-        Next
-        Pump(200)
-        Return File.ReadAllLines(strExplorerLog)
-    End Function
 
     <Test> Public Sub ExploreContainingFolderSelectsTheFile()
         DirectCast(Member(frm, "_ctxtmnuResultsItemExplore"), MenuItem).PerformClick()
-        Assert.That(ExplorerCalls, Iz.EqualTo({"/select," & strRoot & "\a.log"}))
+        Assert.That(explorer.Calls, Iz.EqualTo({"/select," & strRoot & "\a.log"}))
     End Sub
 
     <Test> Public Sub OptionsViewButtonsShowTheirFolders()
@@ -52,7 +36,7 @@ Public Class ResultMenuTests
                              opt.btnDelView.PerformClick()
                              Click(opt, "Cancel")
                          End Sub)
-        Assert.That(ExplorerCalls, Iz.EquivalentTo({"/srv/logs", "/srv/moved files"}))
+        Assert.That(explorer.Calls, Iz.EquivalentTo({"/srv/logs", "/srv/moved files"}))
     End Sub
 
     <Test> Public Sub OpenDoubleClickAndReferenceShowTheCodesMessages()

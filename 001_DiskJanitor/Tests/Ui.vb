@@ -145,3 +145,37 @@ Public Module Ui
     End Function
 
 End Module
+
+''' <summary>
+''' Puts a recording explorer.exe first on the PATH, in strFolder; Calls gives the arguments of
+''' each start. Dispose restores the PATH.
+''' </summary>
+Public Class ExplorerRecorder
+    Implements IDisposable
+
+    Private ReadOnly strLog As String
+    Private ReadOnly strPath As String = Environment.GetEnvironmentVariable("PATH")
+
+    Public Sub New(ByVal strFolder As String)
+        strLog = Path.Combine(strFolder, "explorer.txt")
+        Dim strBin As String = Path.Combine(strFolder, "bin")
+        Directory.CreateDirectory(strBin)
+        File.WriteAllText(strBin & "/explorer.exe", "#!/bin/sh" & vbLf & "printf '%s\n' ""$*"" >> '" & strLog & "'" & vbLf)
+        Process.Start("chmod", "+x " & strBin & "/explorer.exe").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", strBin & ":" & strPath)
+    End Sub
+
+    Public Function Calls() As String()
+        For i As Integer = 1 To 50
+            If File.Exists(strLog) Then Exit For
+            Pump(100)
+        Next
+        Pump(200)
+        Return File.ReadAllLines(strLog)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("PATH", strPath)
+    End Sub
+
+End Class
