@@ -72,6 +72,7 @@ Public Class SettingsTests
         Registry.CurrentUser.DeleteSubKeyTree("Software\RalvovexTest", False)
         Registry.LocalMachine.DeleteSubKeyTree("Software\RalvovexTest", False)
         Dim frm As Form = NewForm("Caption one")
+        frm.Show()
         Change(frm)
         reg.SaveControl(frm)
         reg.SaveContainedControls(frm)
@@ -96,6 +97,7 @@ Public Class SettingsTests
         reg.LoadContainedControls(frmEmpty, "")
         Assert.That(frmEmpty.Controls("pnl").Controls("txt").Text, Iz.EqualTo(""))
         frmAgain.Close()
+        frm.Close()
     End Sub
 
 End Class

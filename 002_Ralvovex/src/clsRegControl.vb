@@ -126,8 +126,8 @@ Public Class clsRegControl
 
     ''' <summary>
     ''' Values: text for TextBox, ComboBox and NumericUpDown; CheckState as a number for CheckBox;
-    ''' "True" or "False" for RadioButton; "state|width|height" for a Form in Normal state, else
-    ''' just the state. A saved Minimized state is not restored.
+    ''' "True" or "False" for RadioButton; "state|width|height" for a shown Form in Normal state,
+    ''' else just the state. A saved Minimized state is not restored.
     ''' </summary>
     Private Sub ControlSaveLoad(ByVal ctlThis As Control, ByVal bSave As Boolean, ByVal strDefault As String)
 
@@ -138,9 +138,10 @@ Public Class clsRegControl
 
         If bSave Then
             If TypeOf ctlThis Is Form Then
+                ' A form that hasn't been shown has no size of its own yet, so only its state is kept.
                 With DirectCast(ctlThis, Form)
                     strValue = CStr(CInt(.WindowState))
-                    If .WindowState = FormWindowState.Normal Then strValue &= "|" & .Width & "|" & .Height
+                    If .WindowState = FormWindowState.Normal AndAlso .IsHandleCreated Then strValue &= "|" & .Width & "|" & .Height
                 End With
             ElseIf TypeOf ctlThis Is CheckBox Then
                 strValue = CStr(CInt(DirectCast(ctlThis, CheckBox).CheckState))
