@@ -18,20 +18,24 @@ Namespace TaskScheduler
 
     Public Class ScheduledTasks
 
-        Friend Shared Function FilePath(ByVal strName As String) As String
+        Private Shared Function Folder() As String
             Dim strFolder As String = Environment.GetEnvironmentVariable("TASKSCHEDULER_DIR")
             If String.IsNullOrEmpty(strFolder) Then
                 strFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "TaskScheduler")
             End If
             Directory.CreateDirectory(strFolder)
-            Return Path.Combine(strFolder, strName & ".job")
+            Return strFolder
+        End Function
+
+        Friend Shared Function FilePath(ByVal strName As String) As String
+            Return Path.Combine(Folder(), strName & ".job")
         End Function
 
         ''' <summary>
         ''' File names of the tasks, "<name>.job".
         ''' </summary>
         Public Function GetTaskNames() As String()
-            Dim arrFiles() As String = Directory.GetFiles(Path.GetDirectoryName(FilePath("x")), "*.job")
+            Dim arrFiles() As String = Directory.GetFiles(Folder(), "*.job")
             For i As Integer = 0 To arrFiles.Length - 1
                 arrFiles(i) = Path.GetFileName(arrFiles(i))
             Next
