@@ -8,7 +8,7 @@ Public Class UtilsTests
     <Test> Public Sub DiskSpaceComesFromTheFileSystemAndABadPathThrows()
         Dim drv As New DriveInfo("/")
         Assert.That(clsUtils.GetSpaceTotal("/"), Iz.EqualTo(drv.TotalSize))
-        Assert.That(clsUtils.GetSpaceFree(Path.GetTempPath()), Iz.EqualTo(drv.TotalFreeSpace).Within(100000000))
+        Assert.That(clsUtils.GetSpaceFree("/"), Iz.EqualTo(drv.TotalFreeSpace).Within(100000000))
         Assert.That(Sub() clsUtils.GetSpaceFree("/no/such/folder"), Throws.Exception.With.Message.EqualTo("Invalid or unreadable drive :/no/such/folder"))
     End Sub
 
