@@ -34,6 +34,19 @@ Public Class AutoTests
         frm.Dispose()
     End Sub
 
+    Private Function StartAuto() As Process
+        Return Process.Start(New ProcessStartInfo("mono", """" & GetType(frmMain).Assembly.Location & """ AUTO") With {.UseShellExecute = False})
+    End Function
+
+    <Test> Public Sub AutoOnAFirstStartOnlyShowsTheWindow()
+        Dim prc As Process = StartAuto()
+        Dim bEnded As Boolean = prc.WaitForExit(8000)
+        If Not bEnded Then prc.Kill()
+        Assert.That(bEnded, Iz.False, "waits for the user")
+        Dim reg As New clsRegControl With {.strKey = "HKEY_CURRENT_USER\" & ProgramKey}
+        Assert.That(reg.SettingLoad("First Use", Nothing, clsRegControl.ForceMainKey.LocalMachine), Iz.EqualTo("False"))
+    End Sub
+
     <Test> Public Sub AutoSearchesWithTheSavedSettingsDeletesLogsAndEnds()
         Dim strRoot As String = NewFolder(), strLogDir As String = NewFolder()
         MakeFile(strRoot & "/old.log", 10, 30)
@@ -41,7 +54,7 @@ Public Class AutoTests
         MakeFile(strRoot & "/old.txt", 10, 30)
         SaveAsEarlierRuns(strRoot, strLogDir)
 
-        Dim prc As Process = Process.Start(New ProcessStartInfo("mono", """" & GetType(frmMain).Assembly.Location & """ AUTO") With {.UseShellExecute = False})
+        Dim prc As Process = StartAuto()
 
         Assert.That(prc.WaitForExit(60000), Iz.True, "the program ends by itself")
         Assert.That(prc.ExitCode, Iz.EqualTo(0))
