@@ -58,10 +58,9 @@ Public Class clsRegControl
     Private Function OpenKey(ByVal strSubKey As String, ByVal udForce As ForceMainKey, ByVal bWrite As Boolean) As RegistryKey
 
         Dim rkHive As RegistryKey
-        Dim strPath As String = clsStringUtils.StringBefore(strKey, "\", False, 1)
-        Dim strHive As String = strPath
+        Dim strHive As String = clsStringUtils.StringBefore(strKey, "\", False, 1)
+        Dim strPath As String = Mid(strKey, strHive.Length + 2)
 
-        If strPath.Length < strKey.Length Then strPath = strKey.Substring(strPath.Length + 1) Else strPath = ""
         If strSubKey <> "" Then strPath &= "\" & strSubKey
 
         If udForce = ForceMainKey.None Then udForce = udForceMainKey
