@@ -70,15 +70,6 @@ Public MustInherit Class AppTest
     End Function
 
     ''' <summary>
-    ''' A new empty folder for the test's files.
-    ''' </summary>
-    Protected Function NewFolder() As String
-        Dim strDir As String = Path.Combine(Path.GetTempPath(), "dj-" & Guid.NewGuid.ToString("N").Substring(0, 8))
-        Directory.CreateDirectory(strDir)
-        Return strDir
-    End Function
-
-    ''' <summary>
     ''' Writes a file of intBytes bytes, last written intDaysOld days ago.
     ''' </summary>
     Protected Function MakeFile(ByVal strPath As String, ByVal intBytes As Integer, Optional ByVal intDaysOld As Integer = 0) As String

@@ -114,6 +114,15 @@ Public Module Ui
     End Function
 
     ''' <summary>
+    ''' A new empty folder for a test's files.
+    ''' </summary>
+    Public Function NewFolder() As String
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "test-" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(strDir)
+        Return strDir
+    End Function
+
+    ''' <summary>
     ''' Lets queued window messages and timers run for about intMs milliseconds.
     ''' </summary>
     Public Sub Pump(ByVal intMs As Integer)
