@@ -69,8 +69,13 @@ Public Class SelectTests
         Assert.That(Checked(frm.rbDelFree, frm.numDelFree, "1", frm.cboDelFree, "bytes"), Iz.EqualTo(""))
         Assert.That(errors.GetError(frm.lblFilesToDelete), Iz.EqualTo(""))
 
-        Assert.That(Checked(frm.rbDelFree, frm.numDelFree, "10000", frm.cboDelFree, "GB", frm.rbOrderBiggest), Does.Contain("c"))
+        Assert.That(Checked(frm.rbDelFree, frm.numDelFree, "10000", frm.cboDelFree, "GB", frm.rbOrderBiggest), Iz.EqualTo("abcd"))
         Assert.That(errors.GetError(frm.lblFilesToDelete), Iz.EqualTo("Couldn't free enough space even by deleting everything in list"))
+
+        ' 15.5 KB still needed: c, b and d give 15 KB, only the last row, a, completes it.
+        DirectCast(Member(frm, "arrDrvDrives"), frmMain.DriveStats())(1).dblFreeBytes = 1024 ^ 3 - 15872
+        Assert.That(Checked(frm.rbDelFree, frm.numDelFree, "1", frm.cboDelFree, "GB", frm.rbOrderBiggest), Iz.EqualTo("abcd"))
+        Assert.That(errors.GetError(frm.lblFilesToDelete), Iz.EqualTo(""))
     End Sub
 
     <Test> Public Sub AllCheckAllCheckNoneAndAHandCheckRecalculateTheTotals()

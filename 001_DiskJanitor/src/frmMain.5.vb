@@ -217,7 +217,7 @@ Partial Public Class frmMain
                 DoMulti = (LastDrv > 1)
 
                 x = 0
-                Do While Not bBailOut And x < lstvwResults.Items.Count - 1
+                Do While Not bBailOut And x <= lstvwResults.Items.Count
                     ' Stays True only if every drive has reached its target in the pass below.
                     ' That ends the loop before another file is checked.
                     bBailOut = True 'use to check if all done
@@ -234,6 +234,8 @@ Partial Public Class frmMain
                         End If
                     Next
                     If Not bBailOut Then
+                        ' Every row is checked and a drive is still short of its target.
+                        If x = lstvwResults.Items.Count Then Exit Do
 
                         itm = lstvwResults.Items(x)
 
