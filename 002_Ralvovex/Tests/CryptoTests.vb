@@ -37,8 +37,10 @@ Public Class CryptoTests
     End Sub
 
     <Test> Public Sub EncryptDecryptRoundTripAndHashes()
-        Dim strSecret As String = clsUtils.Encrypt("payload 1", "key phrase", "iv")
-        Assert.That(clsUtils.Decrypt(strSecret, "key phrase", "iv"), Iz.EqualTo("payload 1"))
+        Dim strPayload As String = "a payload long enough that its Base64 text breaks into two lines"
+        Dim strSecret As String = clsUtils.Encrypt(strPayload, "key phrase", "iv")
+        Assert.That(strSecret, Does.Contain(vbCrLf))
+        Assert.That(clsUtils.Decrypt(strSecret, "key phrase", "iv"), Iz.EqualTo(strPayload))
 
         Assert.That(clsUtils.GetHash("abc"), Iz.EqualTo("A9993E364706816ABA3E25717850C26C9CD0D89D"))
         Assert.That(clsUtils.GetHash("abc", True), Iz.EqualTo("qZk+NkcGgWq6PiVxeFDCbJzQ2J0="))

@@ -441,6 +441,7 @@ Public Class clsCrypto
         If strText = "" Then
             Return ""
         End If
+        strText = Replace(strText, vbCrLf, "")
         Dim byteText() As Byte
         Dim utf As New System.Text.UTF8Encoding
         byteText = utf.GetBytes(strText)
