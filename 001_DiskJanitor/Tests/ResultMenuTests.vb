@@ -70,18 +70,20 @@ Public Class ResultMenuTests
     End Sub
 
     ''' <summary>
-    ''' The window's Closing handler runs while the search goes on.
+    ''' The window is closed, as its close box does, while the search goes on.
     ''' </summary>
-    <Test> Public Sub ClosingDuringASearchStopsItAndSavesTheStates()
+    <Test> Public Sub ClosingDuringASearchStopsItSavesTheStatesAndClosesTheWindow()
         For i As Integer = 1 To 150
             MakeFile(strRoot & "/d" & i & "/f.log", 1)
         Next
-        Later(Sub() Run(frm, "fClosing", frm, New ComponentModel.CancelEventArgs))
+        Dim lvwResults As ListView = Results(frm)
+        Later(Sub() frm.Close())
 
-        Search(frm, strRoot & "/", "f.log")
+        Assert.DoesNotThrow(Sub() Search(frm, strRoot & "/", "f.log"))
 
-        Assert.That(Results(frm).Items.Count, Iz.LessThan(150))
+        Assert.That(lvwResults.Items.Count, Iz.LessThan(150))
         Assert.That(ControlSetting("frmMain", "txtFolder"), Iz.EqualTo(strRoot & "/"))
+        Assert.That(Application.OpenForms.Count, Iz.EqualTo(0))
     End Sub
 
 End Class

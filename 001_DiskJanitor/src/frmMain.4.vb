@@ -6,6 +6,7 @@ Partial Public Class frmMain
 #Region "Declarations"
 
     Dim drvSelectionInitial As DriveStats
+    Dim bCloseAfterSearch As Boolean
 
 #End Region
 
@@ -65,11 +66,13 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub fClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ' Closing during a search clicks Stop first. DoEvents then lets the running search see the
-        ' caption change before the control states are saved.
+        ' Closing during a search clicks Stop first and cancels this close. SearchBegin closes the
+        ' window again once the search has unwound, and the control states are saved then.
         If Strings.Left(btnSearch.Text, 5) = "&Stop" Then
             btnSearch.PerformClick()
-            Application.DoEvents()
+            bCloseAfterSearch = True
+            e.Cancel = True
+            Exit Sub
         End If
 
         'Preserve the state of controls
@@ -266,6 +269,7 @@ Partial Public Class frmMain
 
             btnSearch.Text = "&Search"
             btnSearch.Image = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("DiskJanitor.search.png"))
+            If bCloseAfterSearch Then Me.Close()
         End If
 
 
