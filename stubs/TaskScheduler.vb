@@ -17,6 +17,7 @@ Namespace TaskScheduler
     End Enum
 
     Public Class ScheduledTasks
+        Implements IDisposable
 
         Private Shared Function Folder() As String
             Dim strFolder As String = Environment.GetEnvironmentVariable("TASKSCHEDULER_DIR")
@@ -57,6 +58,12 @@ Namespace TaskScheduler
             File.Delete(FilePath(strName))
             Return True
         End Function
+
+        ''' <summary>
+        ''' Nothing is held open between calls here.
+        ''' </summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
 
     End Class
 

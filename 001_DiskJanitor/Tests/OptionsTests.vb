@@ -52,17 +52,20 @@ Public Class OptionsTests
         FirstStart()
         WithOptions(NewMainForm, Sub(opt)
                                      opt.rbSettingsUser.Checked = True
+                                     opt.txtEmailTo.Text = "user@mail.example"
                                      Click(opt, "Save")
                                  End Sub)
 
         Assert.That(Setting("Machine Settings", clsRegControl.ForceMainKey.LocalMachine), Iz.EqualTo("False"))
         Assert.That(gApp.clsAppSettings.udForceMainKey, Iz.EqualTo(clsRegControl.ForceMainKey.CurrentUser))
-        Dim bUser As Boolean
+        Dim bUser As Boolean, strEmailTo As String = Nothing
         WithOptions(NewMainForm, Sub(opt)
                                      bUser = opt.rbSettingsUser.Checked And Not opt.rbSettingsMachine.Checked
+                                     strEmailTo = opt.txtEmailTo.Text
                                      Click(opt, "Cancel")
                                  End Sub)
         Assert.That(bUser, Iz.True)
+        Assert.That(strEmailTo, Iz.EqualTo("user@mail.example"), "the options are saved in the user hive that is read next")
     End Sub
 
     <Test> Public Sub SmtpAuthenticationComesBackOnlyOnOK()

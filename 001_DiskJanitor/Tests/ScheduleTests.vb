@@ -64,13 +64,18 @@ Public Class ScheduleTests
                 opt.chkSchedEnabled.Checked = False
                 strDisabled = Buttons(opt)
                 bFlagDisabled = Task.Flags = TaskFlags.Disabled
+                Dim tsk As Task = Task()
+                tsk.Flags = TaskFlags.Disabled Or CType(&H10, TaskFlags)
+                tsk.Save()
+                opt.btnSchedRefresh.PerformClick()
+                strDisabled &= " " & Buttons(opt)
                 opt.chkSchedEnabled.Checked = True
                 strEnabled = Buttons(opt)
                 Click(opt, "Cancel")
             End Sub,
             Sub(f) Click(f, "OK"))
 
-        Assert.That(strDisabled, Iz.EqualTo("False False True True True"))
+        Assert.That(strDisabled, Iz.EqualTo("False False True True True False False True True True"), "Disabled with another flag is disabled too")
         Assert.That(bFlagDisabled, Iz.True)
         Assert.That(strEnabled, Iz.EqualTo("True True True True True"))
         Assert.That(Task.Flags, Iz.EqualTo(CType(0, TaskFlags)))

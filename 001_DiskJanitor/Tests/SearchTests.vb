@@ -25,6 +25,19 @@ Public Class SearchTests
         frm.chkSubfolders.Checked = False
         Search(frm, strRoot & "/a", "")
         Assert.That(Rows(frm), Iz.EquivalentTo({"one.log||6 bytes", "two.tmp||7 bytes", "three.txt||8 bytes"}), "one folder: paths relative to it")
+
+        ' Searching inside files, which read 4097 bytes at a time: "NEEDLE" across the first
+        ' boundary is found; "DLE" early on and a last chunk of "NEE" are not one match.
+        Dim bytesAcross() As Byte = Enumerable.Repeat(CByte(AscW("x")), 4100).ToArray()
+        Text.Encoding.ASCII.GetBytes("NEEDLE").CopyTo(bytesAcross, 4094)
+        File.WriteAllBytes(strRoot & "/b/across.txt", bytesAcross)
+        Dim bytesApart() As Byte = Enumerable.Repeat(CByte(AscW("x")), 4100).ToArray()
+        Text.Encoding.ASCII.GetBytes("DLE").CopyTo(bytesApart, 3)
+        Text.Encoding.ASCII.GetBytes("NEE").CopyTo(bytesApart, 4097)
+        File.WriteAllBytes(strRoot & "/b/apart.txt", bytesApart)
+        Results(frm).Items.Clear()
+        frm.SearchDir(New DirectoryInfo(strRoot & "/b"), "*.txt", 0, "NEEDLE", strRoot & "/b", False, True, False)
+        Assert.That(Rows(frm).Select(Function(r) r.Split("|"c)(0)), Iz.EqualTo({"across.txt"}))
     End Sub
 
     <Test> Public Sub AMissingFolderOrBareDriveIsAWarningAndTheRestIsSearched()

@@ -54,6 +54,9 @@ Public Class StartTests
         tsk.Flags = TaskScheduler.TaskFlags.Disabled
         tsk.Save()
         Assert.That(IsScheduled(), Iz.False)
+        tsk.Flags = TaskScheduler.TaskFlags.Disabled Or CType(&H10, TaskScheduler.TaskFlags)
+        tsk.Save()
+        Assert.That(IsScheduled(), Iz.False, "Disabled with another flag")
     End Sub
 
     <Test> Public Sub WindowStatesComeBackAfterARestart()

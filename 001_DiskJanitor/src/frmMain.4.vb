@@ -380,14 +380,22 @@ Partial Public Class frmMain
                             fsFile = fiFile.OpenRead()
                             Dim byteBuffer(4096) As Byte
                             Dim encoder As New System.Text.UTF8Encoding(True)
+                            Dim decoder As System.Text.Decoder = encoder.GetDecoder()
+                            Dim charBuffer(encoder.GetMaxCharCount(byteBuffer.Length)) As Char
+                            Dim intRead As Integer
                             Dim str As String
+                            Dim strTail As String = ""
                             ' Reads in chunks and stops at the first chunk that contains the text.
+                            ' Only the bytes read are decoded, and each chunk is searched after the
+                            ' end of the one before, so text across a chunk boundary is found too.
                             ' A file that can't be opened or read counts as not matching.
-                            While fsFile.Read(byteBuffer, 0, byteBuffer.Length()) > 0 And Not bFound
-                                str = encoder.GetString(byteBuffer)
+                            intRead = fsFile.Read(byteBuffer, 0, byteBuffer.Length())
+                            While intRead > 0 And Not bFound
+                                str = strTail & New String(charBuffer, 0, decoder.GetChars(byteBuffer, 0, intRead, charBuffer, 0))
                                 If InStr(str, strFindinfile) > 0 Then
                                     bFound = True
                                 End If
+                                strTail = Strings.Right(str, strFindinfile.Length - 1)
                                 Application.DoEvents()
                                 If btnSearch.Text = "&Stopping..." Then
                                     ' Once the stream is closed, the next Read throws. The Catch
@@ -395,6 +403,7 @@ Partial Public Class frmMain
                                     fsFile.Close()
                                     sbarResults.Panels(0).Text = "Stopped"
                                 End If
+                                intRead = fsFile.Read(byteBuffer, 0, byteBuffer.Length())
                             End While
                             fsFile.Close()
                         Catch

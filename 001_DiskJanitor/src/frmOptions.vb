@@ -111,9 +111,6 @@ Public Class frmOptions
     End Sub
 
     Public Sub FormSave()
-        gApp.clsAppSettings.SaveControl(Me)
-        gApp.clsAppSettings.SaveContainedControls(Me)
-
         If rbSettingsMachine.Checked Then
             ' Both branches write the flag to HKLM. Only udForceMainKey changes between them.
             gApp.clsAppSettings.SettingSave("Machine Settings", "True", Ralvovex.clsRegControl.ForceMainKey.cForceMainKeyHKLM)
@@ -122,6 +119,10 @@ Public Class frmOptions
             gApp.clsAppSettings.SettingSave("Machine Settings", "False", Ralvovex.clsRegControl.ForceMainKey.cForceMainKeyHKLM)
             gApp.clsAppSettings.udForceMainKey = Ralvovex.clsRegControl.ForceMainKey.cForceMainKeyHKCU
         End If
+
+        ' Saved once the scope is set, so the next load finds them in the chosen hive.
+        gApp.clsAppSettings.SaveControl(Me)
+        gApp.clsAppSettings.SaveContainedControls(Me)
     End Sub
 
     Private Sub btnTestEmail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTestEmail.Click
@@ -157,9 +158,11 @@ Public Class frmOptions
             If oTask.DisplayPropertySheet() Then
                 oTask.Save()
             End If
+            oTask.Close()
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
+        TS.Dispose()
     End Sub
 
     Private Sub chkSchedEnabled_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSchedEnabled.CheckedChanged
@@ -248,10 +251,12 @@ Public Class frmOptions
                     myTask.Flags = TaskScheduler.TaskFlags.Disabled
                 End If
                 myTask.Save()
+                myTask.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
             End Try
         End If
+        mySched.Dispose()
     End Function
     Private Function SchedSettings(ByRef strUsername As String, ByRef bEnabled As Boolean, ByRef strStatus As String) As Boolean
         If SchedExists() <> -1 Then
@@ -264,7 +269,7 @@ Public Class frmOptions
             Try
                 Dim myTask As TaskScheduler.Task = mySched.OpenTask(gApp.strTaskname)
                 strUsername = myTask.AccountName
-                bEnabled = Not (myTask.Flags = TaskScheduler.TaskFlags.Disabled)
+                bEnabled = (myTask.Flags And TaskScheduler.TaskFlags.Disabled) = 0
                 If myTask.Status = &H41303 Then
                     strStatus = "Never Run ("
                 Else
@@ -277,12 +282,15 @@ Public Class frmOptions
                     strStatus = strStatus & " ExitCode:" & myTask.ExitCode
                 End If
                 strStatus = strStatus & ")"
+                myTask.Close()
                 Return True
             Catch ex As Exception
                 strStatus = strStatus & " ErrorCode:"
                 strStatus = strStatus & ex.Message
                 strStatus = strStatus & ")"
                 Return False
+            Finally
+                mySched.Dispose()
             End Try
         End If
     End Function
@@ -321,9 +329,12 @@ Public Class frmOptions
                 End If
             Next
             Me.Cursor = Cursors.Arrow
+            oTask.Close()
         Catch ex As Exception
+            Me.Cursor = Cursors.Arrow
             MessageBox.Show(ex.Message)
         End Try
+        TS.Dispose()
     End Sub
 
     Private Sub btnSchedRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSchedRefresh.Click

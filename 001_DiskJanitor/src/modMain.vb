@@ -104,12 +104,14 @@ Module modMain
         IsScheduled = False
         Try
             tsk = sts.OpenTask(gApp.strTaskname)
-            ' Only a Flags value exactly equal to Disabled counts as not scheduled. Any exception,
-            ' such as a missing task, leaves the result False.
-            IsScheduled = Not CBool(tsk.Flags = TaskScheduler.TaskFlags.Disabled)
+            ' A task with the Disabled flag counts as not scheduled. Any exception, such as a
+            ' missing task, leaves the result False.
+            IsScheduled = (tsk.Flags And TaskScheduler.TaskFlags.Disabled) = 0
+            tsk.Close()
         Catch ex As Exception
 
         End Try
+        sts.Dispose()
     End Function
 
 End Module
