@@ -10,6 +10,8 @@ Public Class CryptoTests
         Assert.That(strEncoded.Replace(vbCrLf, ""), Iz.EqualTo(Convert.ToBase64String(bytes)))
         Assert.That(strEncoded.Split({vbCrLf}, StringSplitOptions.None)(0).Length, Iz.EqualTo(76), "lines of 57 bytes")
         Assert.That(crypto.B64DecodeBytesToBytes(crypto.B64EncodeBytesToBytes(bytes.Take(50).ToArray())), Iz.EqualTo(bytes.Take(50)))
+        Assert.That(crypto.B64DecodeBytesToBytes(crypto.B64EncodeBytesToBytes({7, 0, 0, 0})), Iz.EqualTo({7, 0, 0, 0}), "zero bytes at the end stay")
+        Assert.That(crypto.B64DecodeBytesToBytes({}), Iz.Empty)
         Assert.That(crypto.B64DecodeStringToString(strEncoded), Iz.EqualTo(Text.Encoding.UTF8.GetString(bytes)), "line breaks are skipped")
         Assert.That(crypto.B64EncodeStringToString("Grüße"), Iz.EqualTo(Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("Grüße"))))
         Assert.That(crypto.B64DecodeStringToString(crypto.B64EncodeStringToString("Grüße, world")), Iz.EqualTo("Grüße, world"))
@@ -21,6 +23,11 @@ Public Class CryptoTests
         crypto.B64DecodeFile(strDir & "/in.b64", strDir & "/out.bin")
         Assert.That(File.ReadAllText(strDir & "/in.b64"), Iz.EqualTo(strEncoded))
         Assert.That(File.ReadAllBytes(strDir & "/out.bin"), Iz.EqualTo(bytes))
+        File.WriteAllBytes(strDir & "/short.bin", {1, 2, 3})
+        crypto.B64EncodeFile(strDir & "/short.bin", strDir & "/in.b64")
+        crypto.B64DecodeFile(strDir & "/in.b64", strDir & "/out.bin")
+        Assert.That(File.ReadAllText(strDir & "/in.b64"), Iz.EqualTo("AQID"), "a longer old file is replaced")
+        Assert.That(File.ReadAllBytes(strDir & "/out.bin"), Iz.EqualTo({1, 2, 3}))
     End Sub
 
     <Test> Public Sub TripleDesNeedsTheSameKeyToDecrypt()

@@ -61,7 +61,9 @@ Public Class FileUtilsTests
         Dim pbar As New ProgressBar
         Dim lbl As New Label With {.Text = "100"}
 
-        clsFileUtils.FileCopyWithProgress(strRoot & "/big.bin", strRoot & "/copy.bin", pbar, lbl)
+        Using fsOpenElsewhere As New FileStream(strRoot & "/big.bin", FileMode.Open, FileAccess.Read, FileShare.Read)
+            clsFileUtils.FileCopyWithProgress(strRoot & "/big.bin", strRoot & "/copy.bin", pbar, lbl)
+        End Using
 
         Assert.That(File.ReadAllBytes(strRoot & "/copy.bin"), Iz.EqualTo(bytes))
         Assert.That(clsFileUtils.FileCompare(strRoot & "/big.bin", strRoot & "/copy.bin"), Iz.True)

@@ -28,6 +28,11 @@ Public Class ListViewTests
         Assert.That(Sorted(lv, 2, clsListViewSorter.SortTypeEnum.NumCol, SortOrder.Ascending), Iz.EqualTo("alpha,beta,gamma"))
         Assert.That(Sorted(lv, 2, clsListViewSorter.SortTypeEnum.StringCol, SortOrder.Ascending), Iz.EqualTo("beta,gamma,alpha"), "as text")
         Assert.That(Sorted(lv, 3, clsListViewSorter.SortTypeEnum.FileSizeCol, SortOrder.Descending), Iz.EqualTo("gamma,beta,alpha"))
+
+        lv.Items.Add(New ListViewItem({"delta", "", "-5", "1 KB"}))
+        lv.Items.Add(New ListViewItem({"eps", "2/2/2026", "n/a", "1 KB"}))
+        Assert.That(Sorted(lv, 2, clsListViewSorter.SortTypeEnum.NumCol, SortOrder.Ascending), Iz.EqualTo("eps,delta,alpha,beta,gamma"), "not a number: first")
+        Assert.That(Sorted(lv, 1, clsListViewSorter.SortTypeEnum.DateCol, SortOrder.Ascending), Iz.EqualTo("delta,alpha,gamma,eps,beta"), "no date: first")
     End Sub
 
     <Test> Public Sub CheckAllSaveLoadAndColumnWidths()

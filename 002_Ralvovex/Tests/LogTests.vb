@@ -33,8 +33,46 @@ Public Class LogTests
 
         log.LogToEmail("localhost", "log@mail.example", "ops@mail.example", "Ralvovex log test 2")
         Assert.That(File.ReadAllText(Environment.GetEnvironmentVariable("TEST_MAILLOG")).Substring(intBefore), Does.Contain("Outlook Users:"))
+
+        Dim commands As List(Of String) = SmtpCommands(Sub() log.LogToEmail("127.0.0.2", "log@mail.example", "ops@mail.example", "signed in", False, "", True, "user", "secret"))
+        Assert.That(commands, Has.Member("STARTTLS"), "the credentials only go over an encrypted connection")
+        Assert.That(commands, Has.Member("DATA"))
         log.Close()
     End Sub
+
+    ''' <summary>
+    ''' The commands that send gives a mail server on 127.0.0.2:25, which takes the mail but offers
+    ''' no TLS.
+    ''' </summary>
+    Private Function SmtpCommands(ByVal send As Action) As List(Of String)
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Parse("127.0.0.2"), 25)
+        Dim commands As New List(Of String)
+        listener.Start()
+        Dim server As Threading.Tasks.Task = Threading.Tasks.Task.Run(
+            Sub()
+                Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient()
+                    Dim reader As New StreamReader(client.GetStream())
+                    Dim writer As New StreamWriter(client.GetStream()) With {.AutoFlush = True, .NewLine = vbCrLf}
+                    writer.WriteLine("220 test")
+                    Dim strLine As String = reader.ReadLine()
+                    Do Until strLine Is Nothing OrElse strLine = "QUIT"
+                        commands.Add(strLine)
+                        If strLine = "DATA" Then
+                            writer.WriteLine("354 go on")
+                            Do Until reader.ReadLine() = "."
+                            Loop
+                        End If
+                        writer.WriteLine(If(strLine = "STARTTLS", "454 no TLS here", "250 ok"))
+                        strLine = reader.ReadLine()
+                    Loop
+                    writer.WriteLine("221 bye")
+                End Using
+            End Sub)
+        send()
+        server.Wait(5000)
+        listener.Stop()
+        Return commands
+    End Function
 
     <Test> Public Sub ANonMailServerIsLoggedAsAnError()
         Dim log As New frmLog

@@ -11,7 +11,7 @@ Public Class TextTests
                     Iz.EqualTo({"0 bytes", "999 bytes", "0.98 KB", "1.50 KB", "10.0 KB", "100 KB", "5.00 GB"}))
         Assert.That({"12 bytes", "1.50 KB", "2 MB", "3 GB", "1 TB", "7"}.Select(AddressOf clsFileSize.FormatBytesToNumber),
                     Iz.EqualTo({12, 1536, 2 * 1024 ^ 2, 3 * 1024 ^ 3, 1024 ^ 4, 7}))
-        Assert.That(clsFileSize.FormatBytesToNumber("many KB"), Iz.EqualTo(-1024), "a number that isn't one counts as -1")
+        Assert.That(clsFileSize.FormatBytesToNumber("many KB"), Iz.EqualTo(-1), "a number that isn't one gives -1")
     End Sub
 
     <Test> Public Sub StringBeforeCountsDelimitersFromEitherEnd()
@@ -46,7 +46,7 @@ Public Class TextTests
 
     <Test> Public Sub XmlNodesBecomeTypedValues()
         Dim doc As New XmlDocument
-        doc.LoadXml("<r><when>2026-01-02</when><name>a &amp; b</name><on>1</on><off>2</off><n>42.5</n><bad>x</bad><size>1536</size></r>")
+        doc.LoadXml("<r><when>2026-01-02</when><name>a &amp; b</name><on>1</on><off>2</off><n>42.5</n><bad>x</bad><size>1536</size><big>3221225472</big></r>")
         Dim ns As New XmlNamespaceManager(doc.NameTable)
         Dim root As XmlNode = doc.DocumentElement
 
@@ -62,6 +62,7 @@ Public Class TextTests
 
         Assert.That(clsXML.GetFirstElem(doc, "name", "html"), Iz.EqualTo("a &amp; b"))
         Assert.That(clsXML.GetFirstElem(doc, "size", "bytes"), Iz.EqualTo("1.50 KB"))
+        Assert.That(clsXML.GetFirstElem(doc, "big", "bytes"), Iz.EqualTo("3.00 GB"))
         Assert.That(clsXML.GetFirstElem(doc, "off", "boolean"), Iz.True)
         Assert.That(clsXML.GetFirstElem(doc, "when", "date"), Iz.EqualTo(#1/2/2026#))
     End Sub
@@ -69,6 +70,8 @@ Public Class TextTests
     <Test> Public Sub ConnectionStringNamesEveryPart()
         Assert.That(clsDB.SQLConnectionString("db1", "sales", "sa", "pw", True),
                     Iz.EqualTo("Server=db1;Database=sales;User ID=sa;Password=pw;Trusted_Connection=True;"))
+        Dim csbRead As New Data.Common.DbConnectionStringBuilder With {.ConnectionString = clsDB.SQLConnectionString("db1", "sales", "sa", "p;w=1", False)}
+        Assert.That(csbRead("Password"), Iz.EqualTo("p;w=1"), "a ; or = stays in the password")
     End Sub
 
 End Class

@@ -132,10 +132,8 @@ Public Class clsAppSettings
 
         If bUser Then
             xmlDoc = _xmlUser
-            _bChangedUser = True
         Else
             xmlDoc = _xmlMachine
-            _bChangedMachine = True
         End If
         node = xmlDoc.DocumentElement
         ' The name is placed inside single quotes in the XPath, so a name containing an apostrophe
@@ -351,10 +349,10 @@ Public Class clsAppSettings
 
                 If bUser Then
                     xmlDoc = _xmlUser
-                    _bChangedUser = True
+                    If bSave Then _bChangedUser = True
                 Else
                     xmlDoc = _xmlMachine
-                    _bChangedMachine = True
+                    If bSave Then _bChangedMachine = True
                 End If
 
                 ' Forms are keyed by caption Text, not Name, so changing a caption orphans its

@@ -19,6 +19,7 @@ Public Class clsContextMenu
         ' Here..." becomes "Explore From Here...".
         sKey = sKey.OpenSubKey("Folder\\shell\\" & strShowAs.Replace("&", ""))
         CheckFolderShell = Not sKey Is Nothing
+        If CheckFolderShell Then sKey.Close()
     End Function
 
     Public Shared Sub RemoveFolderShell(Optional ByVal strShowAs As String = Nothing)
@@ -54,9 +55,11 @@ Public Class clsContextMenu
         rkShell.SetValue("", strShowAs)
 
 
-        rkShell = rkShell.CreateSubKey("Command")
+        Dim rkCommand As RegistryKey = rkShell.CreateSubKey("Command")
+        rkShell.Close()
 
-        rkShell.SetValue("", strCommand)
+        rkCommand.SetValue("", strCommand)
+        rkCommand.Close()
 
     End Sub
 #End Region

@@ -109,7 +109,7 @@ Public Class clsCrypto
 
         End If
 
-        strStream = IO.File.Open(ToFile, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+        strStream = IO.File.Open(ToFile, IO.FileMode.Create, IO.FileAccess.Write)
         Dim binWriter As New IO.BinaryWriter(strStream)
         binWriter.Write(base64Bytes)
         binWriter.Close()
@@ -160,7 +160,7 @@ Public Class clsCrypto
                 If base64Bytes(lngLength - 1) = 61 And base64Bytes(lngLength - 2) <> 61 Then ReDim Preserve fileBytes(CType(UBound(fileBytes) - 1, Long))
         End If
 
-        strStream = IO.File.Open(ToFile, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+        strStream = IO.File.Open(ToFile, IO.FileMode.Create, IO.FileAccess.Write)
         Dim binWriter As New IO.BinaryWriter(strStream)
         binWriter.Write(fileBytes)
         binWriter.Close()
@@ -300,11 +300,10 @@ Public Class clsCrypto
             lngFileByte += 3
         Next
 
-        ' Remove trailing 0's from the byte array
-        lngByteGroup = fileBytes.Length - 1
-        While fileBytes(CType(lngByteGroup, Integer)) = CType(0, Byte)
-            lngByteGroup -= 1
-        End While
+        ' Keep the decoded bytes, less one for each "=" of padding at the end
+        lngByteGroup = lngFileByte - 1
+        If lngLength >= 1 AndAlso byteStream(lngLength - 1) = 61 Then lngByteGroup -= 1
+        If lngLength >= 2 AndAlso byteStream(lngLength - 2) = 61 Then lngByteGroup -= 1
         ReDim Preserve fileBytes(CType(lngByteGroup, Integer))
 
         Return fileBytes

@@ -4,11 +4,14 @@ Public Class clsDB
 
         Dim strConnectionString As String = ""
 
-        strConnectionString = "Server=" & strServer & ";"
-        strConnectionString &= "Database=" & strDB & ";"
-        strConnectionString &= "User ID=" & strUser & ";"
-        strConnectionString &= "Password=" & strPassword & ";"
-        strConnectionString &= "Trusted_Connection=" & bIntegratedSecurity & ";"
+        ' The builder quotes a value that holds a ";", "=" or quote, so it stays one value.
+        Dim csbConnection As New System.Data.Common.DbConnectionStringBuilder
+        csbConnection("Server") = strServer
+        csbConnection("Database") = strDB
+        csbConnection("User ID") = strUser
+        csbConnection("Password") = strPassword
+        csbConnection("Trusted_Connection") = bIntegratedSecurity
+        strConnectionString = csbConnection.ConnectionString & ";"
 
         Return strConnectionString
 

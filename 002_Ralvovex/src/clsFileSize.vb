@@ -30,7 +30,7 @@ Public Class clsFileSize
         If IsNumeric(aryFileSize(0)) = True Then
             dblFileSize = CDbl(aryFileSize(0))
         End If
-        If UBound(aryFileSize) > 0 Then
+        If IsNumeric(aryFileSize(0)) AndAlso UBound(aryFileSize) > 0 Then
             Select Case True
                 Case InStr(aryFileSize(1), ONE_BYTE_S, CompareMethod.Text) > 0
                     dblFileSize = dblFileSize * 1

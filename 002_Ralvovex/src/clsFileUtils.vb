@@ -51,7 +51,7 @@ Public Class clsFileUtils
 				' Logical drive path.
 				intPos = 2
 				strRoot = strPath.Substring(0, intPos) & "\"
-				strPath = strPath.Substring(intPos + 1)
+				strPath = strPath.Substring(Math.Min(intPos + 1, strPath.Length))
 			Else
 				strRoot = ""
 				strPath = strPath
@@ -332,7 +332,6 @@ Public Class clsFileUtils
 				' file does not have attribute of interest
 				If bSetAttrib Then
 					Dim faNew As FileAttributes = fa Or filAttrib
-					File.SetAttributes(strPath, faNew)
 					Try
 						File.SetAttributes(strPath, faNew)
 					Catch ex As Exception
@@ -411,7 +410,7 @@ Public Class clsFileUtils
 		Dim lngBytesCopiedSoFar As Long
 		Dim lngFileSize As Long = FileSize(strSource)
 
-		Dim FR As New FileStream(strSource, FileMode.Open)
+		Dim FR As New FileStream(strSource, FileMode.Open, FileAccess.Read)
 		Dim FW As New FileStream(strTarget, FileMode.OpenOrCreate)
 
 		Dim lngMBCopied As Long

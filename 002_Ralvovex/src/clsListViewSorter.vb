@@ -38,14 +38,13 @@ Public Class clsListViewSorter
 				' Compare the two items as a string
 				intCompareResult = String.Compare(lviX.SubItems(colIndex).Text, lviY.SubItems(colIndex).Text)
 			Case SortTypeEnum.DateCol
-				' Compare the two items as dates
-				intCompareResult = DateTime.Compare(CDate(lviX.SubItems(colIndex).Text), CDate(lviY.SubItems(colIndex).Text))
+				' Compare the two items as dates. An empty or invalid date sorts to the top.
+				intCompareResult = DateTime.Compare(If(IsDate(lviX.SubItems(colIndex).Text), CDate(lviX.SubItems(colIndex).Text), DateTime.MinValue), If(IsDate(lviY.SubItems(colIndex).Text), CDate(lviY.SubItems(colIndex).Text), DateTime.MinValue))
 			Case SortTypeEnum.NumCol
 				' Compare the two items as numeric values.
-				' Prefix a zero to the text.
 				' If it's not a valid number, it will sort to the top, which is
 				' what we want.
-				intCompareResult = Decimal.Compare(CDec("0" & lviX.SubItems(colIndex).Text), CDec("0" & lviY.SubItems(colIndex).Text))
+				intCompareResult = Decimal.Compare(If(IsNumeric(lviX.SubItems(colIndex).Text), CDec(lviX.SubItems(colIndex).Text), Decimal.MinValue), If(IsNumeric(lviY.SubItems(colIndex).Text), CDec(lviY.SubItems(colIndex).Text), Decimal.MinValue))
 			Case SortTypeEnum.FileSizeCol
 				' Compare the two items as numeric values.
 				' Convert to numeric then compare.

@@ -12,7 +12,7 @@ Public Class clsProductKeyForm
 
         lblProductName.Text = Application.ProductName
         lblVersion.Text = "v" & clsStringUtils.StringBefore(Application.ProductVersion.ToString, ".", True, 0)
-        lnkLabel.Links.Item(0).LinkData = "http:\\www.ralvovex.example"
+        lnkLabel.Links.Item(0).LinkData = "http://www.ralvovex.example"
 
         Me.AcceptButton = btnOK
         ' Esc also runs btnOK_Click, so it saves a flagged key too.

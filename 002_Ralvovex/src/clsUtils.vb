@@ -150,12 +150,12 @@ Public Class clsUtils
 
             lvi.Checked = strTemp(0)
             lvi.SubItems.Clear()
+            ' The text is set first, so it is sub-item 0 and the values added below follow it.
+            lvi.Text = strTemp(1)
 
             For i = 2 To strTemp.Length - 1
                 lvi.SubItems.Add(strTemp(i))
             Next
-
-            lvi.Text = strTemp(1)
 
             lvwThis.Items.Add(lvi)
 
@@ -796,7 +796,7 @@ Public Class clsUtils
 
         If frmMsg.bResult = True Then result = DialogResult.OK
 
-        frmMsg.Close()
+        frmMsg.Dispose()
 
         TimedMessage = result
 
@@ -1039,8 +1039,8 @@ Public Class clsUtils
                         System.Diagnostics.Process.GetProcessesByName( _
                             System.Diagnostics.Process.GetCurrentProcess.ProcessName)
 
-                ' activate 1st instance
-                AppActivate(apProcesses(0).Id)
+                ' activate 1st instance that isn't this one
+                AppActivate(Array.Find(apProcesses, Function(prc) prc.Id <> System.Diagnostics.Process.GetCurrentProcess.Id).Id)
 
             End If
 

@@ -111,7 +111,7 @@ Public Class clsWMI
 
         Try
 
-            objWMIService = GetObject("winmgmts:root\cimv2")
+            objWMIService = GetObject("winmgmts:\\" & strServer & "\root\cimv2")
             objItem = objWMIService.get("win32_logicaldisk='" & strDisk & "'")
 
             lngrcount = CDbl(objItem.freespace)
@@ -134,7 +134,7 @@ Public Class clsWMI
 
         Try
 
-            objWMIService = GetObject("winmgmts:root\cimv2")
+            objWMIService = GetObject("winmgmts:\\" & strServer & "\root\cimv2")
             objItem = objWMIService.get("win32_logicaldisk='" & strDisk & "'")
 
             lngrcount = CDbl(objItem.size)

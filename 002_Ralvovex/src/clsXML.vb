@@ -68,7 +68,7 @@ Public Class clsXML
         Dim xmlNodes As XmlNodeList
         Dim strValue As String
         Dim dtTest As Date
-        Dim lngValue As Integer
+        Dim lngValue As Long
         Dim bValue As Boolean
 
         xmlNodes = xmlDoc.GetElementsByTagName(strTag)
@@ -90,8 +90,6 @@ Public Class clsXML
                 End If
 
             Case "bytes"
-                ' The value is stored in an Integer, so a byte count above 2,147,483,647
-                ' overflows.
                 lngValue = clsUtils.ToDouble(xmlNodes(0).InnerText)
 
                 GetFirstElem = clsFileSize.FormatBytes(lngValue)

@@ -109,7 +109,8 @@ Public Class frmLog
             If bSmtpAuth Then ' new code to accommodate servers requiring authentication.
                 ' These fields apply only when bSmtpAuth is True. Per the CDO configuration
                 ' schema, 1 selects basic authentication and 2 sends through the network port. The
-                ' port and the 10-second timeout are fixed here.
+                ' port and the 10-second timeout are fixed here, and SSL keeps the credentials off the
+                ' wire in plain text.
                 .Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpauthenticate", 1)
                 .Fields.Add("http://schemas.microsoft.com/cdo/configuration/sendusername", strSmtpUser)
                 .Fields.Add("http://schemas.microsoft.com/cdo/configuration/sendpassword", strSmtpPassword)
@@ -117,7 +118,7 @@ Public Class frmLog
                 .Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpserver", strServer)
                 .Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpconnectiontimeout", 10)
                 .Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpserverport", 25) 'other ports can be used, check with your network administrator
-                .Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpusessl", False) 'SSL can be used but check with your network administrator
+                .Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpusessl", True) 'the user name and password go only over an encrypted connection
             End If
         End With
 
@@ -183,7 +184,7 @@ Public Class frmLog
                 .Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpserver", strServer)
                 .Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpconnectiontimeout", 10)
                 .Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpserverport", 25) 'other ports can be used, check with your network administrator
-                .Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpusessl", False) 'SSL can be used but check with your network administrator
+                .Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpusessl", True) 'the user name and password go only over an encrypted connection
             End If
         End With
 
