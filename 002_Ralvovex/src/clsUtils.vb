@@ -852,6 +852,7 @@ Public Class clsUtils
 
         'start ShellExecuting
         myProcess.Start()
+        Return myProcess
 
     End Function
 
@@ -927,13 +928,13 @@ Public Class clsUtils
         Dim objSHA1 As New System.Security.Cryptography.SHA1CryptoServiceProvider
 
         Dim strRet As String
-        Dim objASCII As New System.Text.ASCIIEncoding()
+        Dim objUTF8 As New System.Text.UTF8Encoding()
         Dim arrToBeHashed() As Byte
         Dim arrHash() As Byte
 
 
         'convert string to byte array
-        arrToBeHashed = objASCII.GetBytes(strString)
+        arrToBeHashed = objUTF8.GetBytes(strString)
 
         '4. Compute the hash for this encoded form
         objSHA1.ComputeHash(arrToBeHashed)

@@ -52,9 +52,10 @@ Public Class clsWMI
 
         ' Record matched by WMI query.
         Dim ManObjRecord As ManagementObject
+        Dim colRecords As ManagementObjectCollection = objMgmtSearcher.Get
 
         ' execute wmi select query for all required records
-        For Each ManObjRecord In objMgmtSearcher.Get
+        For Each ManObjRecord In colRecords
 
             For Each propRecord In ManObjRecord.Properties
 
@@ -62,6 +63,8 @@ Public Class clsWMI
                 oReturn = propRecord.Value
             Next
         Next
+        colRecords.Dispose()
+        objMgmtSearcher.Dispose()
 
 
         'return
