@@ -109,8 +109,7 @@ Public Class frmLog
             If bSmtpAuth Then ' new code to accommodate servers requiring authentication.
                 ' These fields apply only when bSmtpAuth is True. Per the CDO configuration
                 ' schema, 1 selects basic authentication and 2 sends through the network port. The
-                ' port and the 10-second timeout are fixed here, and SSL keeps the credentials off the
-                ' wire in plain text.
+                ' port and the 10-second timeout are fixed here.
                 .Fields.Add("http://schemas.microsoft.com/cdo/configuration/smtpauthenticate", 1)
                 .Fields.Add("http://schemas.microsoft.com/cdo/configuration/sendusername", strSmtpUser)
                 .Fields.Add("http://schemas.microsoft.com/cdo/configuration/sendpassword", strSmtpPassword)
