@@ -1,8 +1,15 @@
+#Region " IMPORTS "
+
 Imports System.Threading
 
+#End Region
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
+
+#Region " CONTROLS "
+
+#End Region
 
 #Region " Windows Form Designer generated code "
 
