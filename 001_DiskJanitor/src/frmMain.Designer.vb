@@ -2,12 +2,6 @@
 
 Imports System.IO
 
-Imports Ralvovex.Utilities
-Imports Ralvovex.Utilities.Files
-Imports DiskJanitor.Xml
-Imports DiskJanitor.Audit
-Imports DiskJanitor.Optimize
-
 #End Region
 
 Partial Public Class frmMain

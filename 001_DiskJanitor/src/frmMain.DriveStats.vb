@@ -1,6 +1,4 @@
-Imports RalvoVex
-Imports RalvoVex.IO
-Imports RalvoVex.Shell
+Imports Ralvovex
 Imports System.Security.Permissions
 Imports System.Xml.Serialization
 Imports Microsoft.Win32
