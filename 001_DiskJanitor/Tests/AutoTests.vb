@@ -14,7 +14,7 @@ Public Class AutoTests
     ''' Saves, under the program's own key, what a user would have set in earlier runs.
     ''' </summary>
     Private Sub SaveAsEarlierRuns(ByVal strFolder As String, ByVal strLogDir As String)
-        gApp.clsAppSettings = New clsRegControl With {.strKey = "HKEY_CURRENT_USER\" & ProgramKey, .udForceMainKey = clsRegControl.ForceMainKey.LocalMachine}
+        gApp.clsAppSettings = New clsRegControl With {.strKey = "HKEY_CURRENT_USER\" & ProgramKey, .udForceMainKey = clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE}
         gApp.clsAppSettings.SettingSave("First Use", "False")
         gApp.bFirstUse = True
         Dim opt As New frmOptions
@@ -44,7 +44,7 @@ Public Class AutoTests
         If Not bEnded Then prc.Kill()
         Assert.That(bEnded, Iz.False, "waits for the user")
         Dim reg As New clsRegControl With {.strKey = "HKEY_CURRENT_USER\" & ProgramKey}
-        Assert.That(reg.SettingLoad("First Use", Nothing, clsRegControl.ForceMainKey.LocalMachine), Iz.EqualTo("False"))
+        Assert.That(reg.SettingLoad("First Use", Nothing, clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE), Iz.EqualTo("False"))
     End Sub
 
     <Test> Public Sub AutoSearchesWithTheSavedSettingsDeletesLogsAndEnds()

@@ -56,8 +56,8 @@ Public Class OptionsTests
                                      Click(opt, "Save")
                                  End Sub)
 
-        Assert.That(Setting("Machine Settings", clsRegControl.ForceMainKey.LocalMachine), Iz.EqualTo("False"))
-        Assert.That(gApp.clsAppSettings.udForceMainKey, Iz.EqualTo(clsRegControl.ForceMainKey.CurrentUser))
+        Assert.That(Setting("Machine Settings", clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE), Iz.EqualTo("False"))
+        Assert.That(gApp.clsAppSettings.udForceMainKey, Iz.EqualTo(clsRegControl.ForceMainKey.HKEY_CURRENT_USER))
         Dim bUser As Boolean, strEmailTo As String = Nothing
         WithOptions(NewMainForm, Sub(opt)
                                      bUser = opt.rbSettingsUser.Checked And Not opt.rbSettingsMachine.Checked

@@ -22,7 +22,7 @@ Public Class StartTests
         Assert.That(strTitle, Does.StartWith("DiskJanitor v").And.EndsWith(" (unlicensed)"))
         Assert.That(arrValues, Iz.EqualTo({"%Temp%", "*.*", "True", "True", "3", "days", "MB", "True"}))
         Assert.That(seen(1), Does.StartWith("Reference Guide: Couldn't find '").And.EndsWith("DiskJanitor Reference.mht'"))
-        Assert.That(Setting("First Use", clsRegControl.ForceMainKey.LocalMachine), Iz.EqualTo("False"))
+        Assert.That(Setting("First Use", clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE), Iz.EqualTo("False"))
         Assert.That(ControlSetting("frmOptions", "txtMoveToFolder"), Iz.EqualTo("C:\Disk Janitor Files"))
         Assert.That(Application.OpenForms.Count, Iz.EqualTo(0))
     End Sub
@@ -40,8 +40,8 @@ Public Class StartTests
 
         Assert.That(seen.Count, Iz.EqualTo(1), "not a first start: no guide")
         Assert.That(strFolder, Iz.EqualTo("/srv/stored"))
-        Assert.That(gApp.clsAppSettings.udForceMainKey, Iz.EqualTo(clsRegControl.ForceMainKey.CurrentUser))
-        Assert.That(Setting("First Use", clsRegControl.ForceMainKey.LocalMachine), Iz.Null)
+        Assert.That(gApp.clsAppSettings.udForceMainKey, Iz.EqualTo(clsRegControl.ForceMainKey.HKEY_CURRENT_USER))
+        Assert.That(Setting("First Use", clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE), Iz.Null)
     End Sub
 
     <Test> Public Sub IsScheduledOnlyForAnEnabledTask()

@@ -43,7 +43,7 @@ Public Class frmOptions
         gApp.clsAppSettings.LoadContainedControls(Me, "")
         ' The scope flag is always read from HKLM, whatever the current scope, and is treated as
         ' True when missing. This lets both scopes find it.
-        If CBool(gApp.clsAppSettings.SettingLoad("Machine Settings", "True", Ralvovex.clsRegControl.ForceMainKey.cForceMainKeyHKLM)) = True Then
+        If CBool(gApp.clsAppSettings.SettingLoad("Machine Settings", "True", Ralvovex.clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE)) = True Then
             rbSettingsMachine.Checked = True
             rbSettingsUser.Checked = False
         Else
@@ -113,11 +113,11 @@ Public Class frmOptions
     Public Sub FormSave()
         If rbSettingsMachine.Checked Then
             ' Both branches write the flag to HKLM. Only udForceMainKey changes between them.
-            gApp.clsAppSettings.SettingSave("Machine Settings", "True", Ralvovex.clsRegControl.ForceMainKey.cForceMainKeyHKLM)
-            gApp.clsAppSettings.udForceMainKey = Ralvovex.clsRegControl.ForceMainKey.cForceMainKeyHKLM
+            gApp.clsAppSettings.SettingSave("Machine Settings", "True", Ralvovex.clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE)
+            gApp.clsAppSettings.udForceMainKey = Ralvovex.clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE
         Else
-            gApp.clsAppSettings.SettingSave("Machine Settings", "False", Ralvovex.clsRegControl.ForceMainKey.cForceMainKeyHKLM)
-            gApp.clsAppSettings.udForceMainKey = Ralvovex.clsRegControl.ForceMainKey.cForceMainKeyHKCU
+            gApp.clsAppSettings.SettingSave("Machine Settings", "False", Ralvovex.clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE)
+            gApp.clsAppSettings.udForceMainKey = Ralvovex.clsRegControl.ForceMainKey.HKEY_CURRENT_USER
         End If
 
         ' Saved once the scope is set, so the next load finds them in the chosen hive.

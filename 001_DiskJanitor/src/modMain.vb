@@ -37,10 +37,10 @@ Module modMain
 
         ' This is always read from LocalMachine, and a missing value defaults to True, so
         ' machine-wide settings win unless turned off there.
-        If CBool(gApp.clsAppSettings.SettingLoad("Machine Settings", "True", clsRegControl.ForceMainKey.LocalMachine)) = True Then
-            gApp.clsAppSettings.udForceMainKey = clsRegControl.ForceMainKey.LocalMachine
+        If CBool(gApp.clsAppSettings.SettingLoad("Machine Settings", "True", clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE)) = True Then
+            gApp.clsAppSettings.udForceMainKey = clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE
         Else
-            gApp.clsAppSettings.udForceMainKey = clsRegControl.ForceMainKey.CurrentUser
+            gApp.clsAppSettings.udForceMainKey = clsRegControl.ForceMainKey.HKEY_CURRENT_USER
         End If
 
         Dim frmMain As New frmMain

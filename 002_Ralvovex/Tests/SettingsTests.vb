@@ -85,9 +85,9 @@ Public Class SettingsTests
         frmAgain.Show()
 
         Assert.That(Values(frmAgain), Iz.EqualTo(Values(frm)))
-        Assert.That({reg.SettingLoad("Kept"), reg.SettingLoad("Kept", "", clsRegControl.ForceMainKey.cForceMainKeyHKLM), reg.SettingLoad("None", "def")},
+        Assert.That({reg.SettingLoad("Kept"), reg.SettingLoad("Kept", "", clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE), reg.SettingLoad("None", "def")},
                     Iz.EqualTo({"user", "machine", "def"}))
-        reg.udForceMainKey = clsRegControl.ForceMainKey.LocalMachine
+        reg.udForceMainKey = clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE
         Assert.That(reg.SettingLoad("Kept"), Iz.EqualTo("machine"))
 
         Dim frmEmpty As Form = NewForm("x")

@@ -10,17 +10,10 @@ Imports Microsoft.Win32
 ''' </remarks>
 Public Class clsRegControl
 
-    ''' <summary>
-    ''' The HKEY_ and cForceMainKey names stand for the same two hives.
-    ''' </summary>
     Public Enum ForceMainKey
         None = 0
-        LocalMachine = 1
-        CurrentUser = 2
-        HKEY_LOCAL_MACHINE = LocalMachine
-        HKEY_CURRENT_USER = CurrentUser
-        cForceMainKeyHKLM = LocalMachine
-        cForceMainKeyHKCU = CurrentUser
+        HKEY_LOCAL_MACHINE = 1
+        HKEY_CURRENT_USER = 2
     End Enum
 
     Public strKey As String = "HKEY_CURRENT_USER\Software\" & Application.ProductName
@@ -65,10 +58,10 @@ Public Class clsRegControl
 
         If udForce = ForceMainKey.None Then udForce = udForceMainKey
         If udForce = ForceMainKey.None Then
-            If strHive.ToUpper = "HKEY_LOCAL_MACHINE" Then udForce = ForceMainKey.LocalMachine Else udForce = ForceMainKey.CurrentUser
+            If strHive.ToUpper = "HKEY_LOCAL_MACHINE" Then udForce = ForceMainKey.HKEY_LOCAL_MACHINE Else udForce = ForceMainKey.HKEY_CURRENT_USER
         End If
 
-        If udForce = ForceMainKey.LocalMachine Then rkHive = Registry.LocalMachine Else rkHive = Registry.CurrentUser
+        If udForce = ForceMainKey.HKEY_LOCAL_MACHINE Then rkHive = Registry.LocalMachine Else rkHive = Registry.CurrentUser
 
         If bWrite Then Return rkHive.CreateSubKey(strPath)
         Return rkHive.OpenSubKey(strPath)
