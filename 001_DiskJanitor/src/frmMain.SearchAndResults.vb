@@ -198,7 +198,7 @@ Partial Public Class frmMain
                         ' False for bShowDirs keeps folder rows, whose size column is empty, out
                         ' of the list. Relative paths are used only when a single folder is
                         ' searched.
-                        SearchDir(diSearchFolder, txtSearchPattern.Text, drvSelectionSize.dblTotalBytes, strFindinfile, strDir, False, Not bMultipleFolders, bShowSubDirs)
+                        SearchDir(diSearchFolder, txtSearchPattern.Text, drvSelectionSize.dblTotalBytes, strFindinFile, strDir, False, Not bMultipleFolders, bShowSubDirs)
                         Me.Cursor = Cursors.Arrow
 
                         ' The list is cleared only once, before the folder loop, so this count and
@@ -278,7 +278,7 @@ Partial Public Class frmMain
     Public Sub SearchDir(ByVal diSearchFolder As System.IO.DirectoryInfo, _
                             ByVal strPatterns As String, _
                             ByRef dblTotalSize As Long, _
-                            Optional ByVal strFindinfile As String = "", _
+                            Optional ByVal strFindinFile As String = "", _
                             Optional ByVal strRootFolder As String = "", _
                             Optional ByVal bShowDirs As Boolean = True, _
                             Optional ByVal bRelPaths As Boolean = False, _
@@ -326,7 +326,7 @@ Partial Public Class frmMain
             End If
 
             'Search through subdirectories, if so desired
-            If strFindinfile = "" And bShowDirs Then
+            If strFindinFile = "" And bShowDirs Then
                 Dim lviThis As ListViewItem
                 Try
                     ' A folder that can't be listed yields Nothing and is skipped without a
@@ -372,7 +372,7 @@ Partial Public Class frmMain
             If Not fiFiles Is Nothing Then
                 Dim bFound As Boolean
                 For Each fiFile In fiFiles
-                    If strFindinfile <> "" Then
+                    If strFindinFile <> "" Then
                         Dim fsFile As IO.FileStream
 
                         bFound = False
@@ -392,10 +392,10 @@ Partial Public Class frmMain
                             intRead = fsFile.Read(byteBuffer, 0, byteBuffer.Length())
                             While intRead > 0 And Not bFound
                                 str = strTail & New String(charBuffer, 0, decoder.GetChars(byteBuffer, 0, intRead, charBuffer, 0))
-                                If InStr(str, strFindinfile) > 0 Then
+                                If InStr(str, strFindinFile) > 0 Then
                                     bFound = True
                                 End If
-                                strTail = Strings.Right(str, strFindinfile.Length - 1)
+                                strTail = Strings.Right(str, strFindinFile.Length - 1)
                                 Application.DoEvents()
                                 If btnSearch.Text = "&Stopping..." Then
                                     ' Once the stream is closed, the next Read throws. The Catch
@@ -451,7 +451,7 @@ Partial Public Class frmMain
                 For Each diSearchSubFolder In diSubfolders
                     ' Recursion keeps the top-level root, so relative paths are always measured
                     ' from the folder the user chose.
-                    SearchDir(diSearchSubFolder, strPatterns, dblTotalSize, strFindinfile, strRootFolder, bShowDirs, bRelPaths, True)
+                    SearchDir(diSearchSubFolder, strPatterns, dblTotalSize, strFindinFile, strRootFolder, bShowDirs, bRelPaths, True)
                     Application.DoEvents()
                 Next diSearchSubFolder
             End If
@@ -523,7 +523,7 @@ Partial Public Class frmMain
                 Try
                     Dim bContextExists, bBeginningFound, bEndingFound, bAllOK As Boolean
                     Dim byteBuffer() As Byte, byteBufferNext() As Byte
-                    Dim strUnRev As String
+                    Dim strContext As String
                     Dim strPrefix As String
                     Dim fiFinal As System.IO.FileInfo
                     Dim fsFinal As IO.FileStream
@@ -542,8 +542,8 @@ Partial Public Class frmMain
                     While bContinue And Not bAllOK
                         intCount = fsFinal.Read(byteBuffer, 0, byteBuffer.Length())
                         If intCount > 0 Then
-                            strUnRev = encoder.GetString(byteBuffer, 0, intCount)
-                            If InStr(strUnRev, strFindinFile, CompareMethod.Text) > 0 Then
+                            strContext = encoder.GetString(byteBuffer, 0, intCount)
+                            If InStr(strContext, strFindinFile, CompareMethod.Text) > 0 Then
                                 bAllOK = True
                             End If
                             Application.DoEvents()
@@ -572,17 +572,17 @@ Partial Public Class frmMain
                     strPrefix = "\par "
                     ' Backslashes are escaped before braces. Otherwise the backslashes added for
                     ' braces would be doubled.
-                    strUnRev = Replace(strUnRev, "\", "\\")
-                    strUnRev = Replace(strUnRev, "{", "\{")
-                    strUnRev = Replace(strUnRev, "}", "\}")
+                    strContext = Replace(strContext, "\", "\\")
+                    strContext = Replace(strContext, "{", "\{")
+                    strContext = Replace(strContext, "}", "\}")
                     ' CRLF is replaced before lone CR and LF, so each Windows line break becomes
                     ' one paragraph mark, not two.
-                    strUnRev = Replace(strUnRev, vbCrLf, strPrefix)
-                    strUnRev = Replace(strUnRev, vbCr, strPrefix)
-                    strUnRev = Replace(strUnRev, vbLf, strPrefix)
+                    strContext = Replace(strContext, vbCrLf, strPrefix)
+                    strContext = Replace(strContext, vbCr, strPrefix)
+                    strContext = Replace(strContext, vbLf, strPrefix)
                     ' Matches are found case-insensitively and wrapped in colour 1 and bold, then
                     ' reset to colour 0.
-                    strUnRev = Replace(strUnRev, strFindinFile, "\cf1 \b " & strFindinFile & "\b0 \cf0 ", 1, -1, CompareMethod.Text)
+                    strContext = Replace(strContext, strFindinFile, "\cf1 \b " & strFindinFile & "\b0 \cf0 ", 1, -1, CompareMethod.Text)
                     Dim strFirst, strLast As String
                     strFirst = ""
                     strLast = ""

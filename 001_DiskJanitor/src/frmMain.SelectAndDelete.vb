@@ -8,7 +8,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Yellow marks the current selection as stale until Select is pressed again.
     ''' </summary>
-    Private Sub cboDtUnits_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboDelAge.SelectedIndexChanged
+    Private Sub cboDelAge_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboDelAge.SelectedIndexChanged
         btnSelect.BackColor = Color.Yellow
     End Sub
 
@@ -71,7 +71,7 @@ Partial Public Class frmMain
                 clsUtils.ListViewCheckAll(lstvwResults, False)
 
                 Dim strUnit As String
-                Dim lngX As Long
+                Dim lngDaysPerUnit As Long
                 Dim lngDiff As Long
                 Dim itm As System.Windows.Forms.ListViewItem
 
@@ -79,21 +79,21 @@ Partial Public Class frmMain
                 strUnit = LCase(cboDelAge.Text)
                 ' Converts the unit to days, counting a month as 31 and a year as 365. 2 weeks
                 ' gives an age of 14, so a file dated 14 or more calendar days ago is checked. Any
-                ' other unit text leaves lngX at 0, so every file not dated in the future is
-                ' checked.
+                ' other unit text leaves lngDaysPerUnit at 0, so every file not dated in the future
+                ' is checked.
                 Select Case strUnit
                     Case "days"
-                        lngX = 1
+                        lngDaysPerUnit = 1
                     Case "weeks"
-                        lngX = 7
+                        lngDaysPerUnit = 7
                     Case "months"
-                        lngX = 31
+                        lngDaysPerUnit = 31
                     Case "years"
-                        lngX = 365
+                        lngDaysPerUnit = 365
                 End Select
 
                 Dim lngAge As Long
-                lngAge = CLng(numDelAge.Text) * lngX
+                lngAge = CLng(numDelAge.Text) * lngDaysPerUnit
                 x = 0
                 Do While Not bBailOut And x < lstvwResults.Items.Count
 
@@ -240,14 +240,14 @@ Partial Public Class frmMain
                         itm = lstvwResults.Items(x)
 
                         If DoMulti Then
-                            Dim iCorr As Integer
+                            Dim iDrive As Integer
 
                             ' A file is left unchecked if its path matches no drive or its drive
                             ' is already done. x still moves on to the next file.
-                            iCorr = GetDriveIndex(itm.SubItems(1).Text)
-                            If iCorr <> -1 Then
-                                If drvOver(iCorr).lngFileCount = 0 Then
-                                    drvOver(iCorr).dblTotalBytes += clsFileSize.FormatBytesToNumber(itm.SubItems(2).Text)
+                            iDrive = GetDriveIndex(itm.SubItems(1).Text)
+                            If iDrive <> -1 Then
+                                If drvOver(iDrive).lngFileCount = 0 Then
+                                    drvOver(iDrive).dblTotalBytes += clsFileSize.FormatBytesToNumber(itm.SubItems(2).Text)
                                     itm.Checked = True
                                 End If
                             End If
@@ -311,14 +311,14 @@ Partial Public Class frmMain
             drvDeletionSize(x).dblTotalBytes = 0
         Next
 
-        Dim iCorr As Integer
+        Dim iDrive As Integer
         For Each itm As ListViewItem In lstvwResults.CheckedItems
 
             If DoMulti Then
-                iCorr = GetDriveIndex(itm.SubItems(1).Text)
-                If iCorr <> -1 Then
-                    drvDeletionSize(iCorr).dblTotalBytes += clsFileSize.FormatBytesToNumber(itm.SubItems(2).Text)
-                    drvDeletionSize(iCorr).lngFileCount += 1
+                iDrive = GetDriveIndex(itm.SubItems(1).Text)
+                If iDrive <> -1 Then
+                    drvDeletionSize(iDrive).dblTotalBytes += clsFileSize.FormatBytesToNumber(itm.SubItems(2).Text)
+                    drvDeletionSize(iDrive).lngFileCount += 1
                 End If
             Else
                 drvDeletionSize(1).dblTotalBytes += clsFileSize.FormatBytesToNumber(itm.SubItems(2).Text)
