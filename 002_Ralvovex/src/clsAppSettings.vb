@@ -140,9 +140,9 @@ Public Class clsAppSettings
         ' makes SelectSingleNode throw.
         childnode = node.SelectSingleNode("Settings/Setting[@Name='" & strName & "']")
         If Not (childnode Is Nothing) Then
-            Dim X As XmlNode = childnode.SelectSingleNode("Value")
-            If Not X Is Nothing Then
-                strValue = X.InnerText
+            Dim xmlValueNode As XmlNode = childnode.SelectSingleNode("Value")
+            If Not xmlValueNode Is Nothing Then
+                strValue = xmlValueNode.InnerText
             Else
                 strValue = strDefValue
             End If
@@ -226,8 +226,8 @@ Public Class clsAppSettings
     ''' </summary>
     Private Sub ControlSaveLoad(ByVal ctlThis As System.Windows.Forms.Control, ByVal bContained As Boolean, ByVal bSave As Boolean, Optional ByVal strDefault As String = "", Optional ByVal bUser As Boolean = True)
 
-        Dim intIsDefault As Boolean
-        Dim intPropertySupported As Boolean
+        Dim bNoDefault As Boolean
+        Dim bPropertySupported As Boolean
         Dim strControlType As String
         Dim strPropertyValue As String
         Dim strControlName As String
@@ -251,15 +251,14 @@ Public Class clsAppSettings
             End If
         Else
             
-            ' intIsDefault True means "no default": when nothing is stored, the control is left
-            ' untouched.
+            ' With no default, a control that has nothing stored is left untouched.
             If strDefault Is Nothing Then
                 strDefault = ""
-                intIsDefault = True
+                bNoDefault = True
             Else
-                intIsDefault = False
+                bNoDefault = False
             End If
-            intPropertySupported = True
+            bPropertySupported = True
             strControlType = ctlThis.GetType.ToString
             ' This inner button control of a NumericUpDown is swapped for its parent, so the value
             ' is kept under the NumericUpDown's name and type.
@@ -335,11 +334,11 @@ Public Class clsAppSettings
                     End With
 
                 Case Else
-                    intPropertySupported = False
+                    bPropertySupported = False
             End Select
 
 
-            If intPropertySupported Then
+            If bPropertySupported Then
                 Dim xmlDoc As XmlDocument
                 Dim xmlNode As XmlNode
                 Dim xmlChildNode As XmlNode
@@ -378,12 +377,12 @@ Public Class clsAppSettings
                         strPropertyValue = strDefault
                     Else
                         ' A stored value is always applied, even when no default was given.
-                        intIsDefault = False
+                        bNoDefault = False
                         strPropertyValue = xmlChildNode.InnerText
                     End If
                     xmlChildNode = Nothing
 
-                    If Not intIsDefault Then
+                    If Not bNoDefault Then
                         ' Conversion errors are swallowed, and the control keeps its current
                         ' state. For DateTimePicker, Value is set before Checked, so a bad date
                         ' also leaves Checked unchanged.
@@ -468,21 +467,21 @@ Public Class clsAppSettings
     Private Function XMLChildOpenOrCreate(ByVal xmlDoc As XmlDocument, ByVal xmlNode As XmlElement, ByVal strChildName As String, Optional ByVal strIdName As String = "", Optional ByVal strIdValue As String = "") As XmlNode
         'This function only works for Attributes called "Name" tring to select siblings that have
         'other named attributes will fail unless you are selecting only one of them.
-        Dim yNode As XmlNode
+        Dim xmlChildNode As XmlNode
         If strIdName = "" Then
-            yNode = xmlNode.SelectSingleNode(strChildName)
+            xmlChildNode = xmlNode.SelectSingleNode(strChildName)
         Else
-            yNode = xmlNode.SelectSingleNode(strChildName & "[@" & strIdName & "='" & strIdValue & "']")
+            xmlChildNode = xmlNode.SelectSingleNode(strChildName & "[@" & strIdName & "='" & strIdValue & "']")
         End If
 
-        If yNode Is Nothing Then
-            yNode = xmlDoc.CreateElement(strChildName)
+        If xmlChildNode Is Nothing Then
+            xmlChildNode = xmlDoc.CreateElement(strChildName)
             If strIdName <> "" Then
-                XMLAttributeSet(xmlDoc, yNode, strIdValue, strIdName)
+                XMLAttributeSet(xmlDoc, xmlChildNode, strIdValue, strIdName)
             End If
-            xmlNode.AppendChild(yNode)
+            xmlNode.AppendChild(xmlChildNode)
         End If
-        Return yNode
+        Return xmlChildNode
     End Function
 #End Region
 End Class

@@ -31,13 +31,13 @@ Public Class clsCrypto
 
         If bB64Init = False Then B64Init()
 
-        Dim strStream As IO.FileStream = IO.File.Open(FromFile, IO.FileMode.Open, IO.FileAccess.Read)
-        Dim binReader As New IO.BinaryReader(strStream)
+        Dim fsFile As IO.FileStream = IO.File.Open(FromFile, IO.FileMode.Open, IO.FileAccess.Read)
+        Dim binReader As New IO.BinaryReader(fsFile)
 
-        Dim byteStream() As Byte = binReader.ReadBytes(CType(strStream.Length, Integer))
+        Dim byteStream() As Byte = binReader.ReadBytes(CType(fsFile.Length, Integer))
 
         binReader.Close()
-        strStream.Close()
+        fsFile.Close()
 
         Dim lngFullGroups As Long
         Dim lngPartGroups As Byte
@@ -109,24 +109,24 @@ Public Class clsCrypto
 
         End If
 
-        strStream = IO.File.Open(ToFile, IO.FileMode.Create, IO.FileAccess.Write)
-        Dim binWriter As New IO.BinaryWriter(strStream)
+        fsFile = IO.File.Open(ToFile, IO.FileMode.Create, IO.FileAccess.Write)
+        Dim binWriter As New IO.BinaryWriter(fsFile)
         binWriter.Write(base64Bytes)
         binWriter.Close()
-        strStream.Close()
+        fsFile.Close()
 
     End Function
 
     Public Function B64DecodeFile(ByVal FromFile As String, ByVal ToFile As String)
         If bB64Init = False Then B64Init()
 
-        Dim strStream As IO.FileStream = IO.File.Open(FromFile, IO.FileMode.Open, IO.FileAccess.Read)
-        Dim binReader As New IO.BinaryReader(strStream)
+        Dim fsFile As IO.FileStream = IO.File.Open(FromFile, IO.FileMode.Open, IO.FileAccess.Read)
+        Dim binReader As New IO.BinaryReader(fsFile)
 
-        Dim byteStream() As Byte = binReader.ReadBytes(CType(strStream.Length, Integer))
+        Dim byteStream() As Byte = binReader.ReadBytes(CType(fsFile.Length, Integer))
 
         binReader.Close()
-        strStream.Close()
+        fsFile.Close()
 
         Dim base64Bytes(UBound(byteStream)) As Byte
         Dim lngByte As Long = 0
@@ -160,11 +160,11 @@ Public Class clsCrypto
                 If base64Bytes(lngLength - 1) = 61 And base64Bytes(lngLength - 2) <> 61 Then ReDim Preserve fileBytes(CType(UBound(fileBytes) - 1, Long))
         End If
 
-        strStream = IO.File.Open(ToFile, IO.FileMode.Create, IO.FileAccess.Write)
-        Dim binWriter As New IO.BinaryWriter(strStream)
+        fsFile = IO.File.Open(ToFile, IO.FileMode.Create, IO.FileAccess.Write)
+        Dim binWriter As New IO.BinaryWriter(fsFile)
         binWriter.Write(fileBytes)
         binWriter.Close()
-        strStream.Close()
+        fsFile.Close()
 
     End Function
 

@@ -413,34 +413,33 @@ Public Class clsFileUtils
 		Dim FR As New FileStream(strSource, FileMode.Open, FileAccess.Read)
 		Dim FW As New FileStream(strTarget, FileMode.OpenOrCreate)
 
-		Dim lngMBCopied As Long
+		Dim lngBytesCopiedTotal As Long
 		' The label carries a running byte total across calls, so several files can share one
 		' counter. A caller cancels by setting its text to "STOP".
 		If Not (lblStatus Is Nothing) Then
 			If IsNumeric(lblStatus.Text) Then
-				lngMBCopied = CLng(lblStatus.Text)
+				lngBytesCopiedTotal = CLng(lblStatus.Text)
 			End If
 		End If
 
-		Dim lngBytesRead As Int32
+		Dim intBytesRead As Int32
 		Do
-			lngBytesRead = FR.Read(abyBuff, 0, abyBuff.Length)
-			If lngBytesRead > 0 Then
-				FW.Write(abyBuff, 0, lngBytesRead)
-				lngBytesCopiedSoFar += lngBytesRead
+			intBytesRead = FR.Read(abyBuff, 0, abyBuff.Length)
+			If intBytesRead > 0 Then
+				FW.Write(abyBuff, 0, intBytesRead)
+				lngBytesCopiedSoFar += intBytesRead
 				clsUtils.ProgressBarSetValueSafely(pbarProgress, CInt(clsUtils.PercentOf100(lngBytesCopiedSoFar, lngFileSize)))
 				System.Windows.Forms.Application.DoEvents()
 				If Not (lblStatus Is Nothing) Then
 					If lblStatus.Text = "STOP" Then
 						Exit Do
 					Else
-						' Counts bytes, not megabytes.
-						lngMBCopied += lngBytesRead
-						lblStatus.Text = CStr(lngMBCopied)
+						lngBytesCopiedTotal += intBytesRead
+						lblStatus.Text = CStr(lngBytesCopiedTotal)
 					End If
 				End If
 			End If
-		Loop Until lngBytesRead = 0
+		Loop Until intBytesRead = 0
 
 		FR.Close()
 		FW.Flush()

@@ -19,10 +19,10 @@ Public Class clsUtils
     Public Shared Function GetSpaceFree(ByVal strPath As String) As Long
 
         'freespaceavailabletocaller , bytesofdisk, totalfreebytes
-        Dim i, j, k, l As Long
-        i = GetDiskFreeSpaceEx(strPath, j, k, l)
-        If i > 0 Then
-            Return l
+        Dim lngResult, lngFreeToCaller, lngTotalBytes, lngTotalFree As Long
+        lngResult = GetDiskFreeSpaceEx(strPath, lngFreeToCaller, lngTotalBytes, lngTotalFree)
+        If lngResult > 0 Then
+            Return lngTotalFree
         Else
             Throw New Exception("Invalid or unreadable drive :" & strPath)
         End If
@@ -39,10 +39,10 @@ Public Class clsUtils
     Public Shared Function GetSpaceTotal(ByVal strPath As String) As Long
 
         'freespaceavailabletocaller , bytesofdisk, totalfreebytes
-        Dim i, j, k, l As Long
-        i = GetDiskFreeSpaceEx(strPath, j, k, l)
-        If i > 0 Then
-            Return k
+        Dim lngResult, lngFreeToCaller, lngTotalBytes, lngTotalFree As Long
+        lngResult = GetDiskFreeSpaceEx(strPath, lngFreeToCaller, lngTotalBytes, lngTotalFree)
+        If lngResult > 0 Then
+            Return lngTotalBytes
         Else
             Throw New Exception("Invalid or unreadable drive :" & strPath)
         End If

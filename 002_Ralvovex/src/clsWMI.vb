@@ -28,13 +28,13 @@ Public Class clsWMI
         Dim oReturn As Object
         Dim propRecord As System.Management.PropertyData
 
-        Dim strMess(0) As String
-        strMess(0) = strPropReturnName
+        Dim strProperties(0) As String
+        strProperties(0) = strPropReturnName
 
         Dim objSelectQuery As New _
                 SelectQuery(strWMIClass, _
                         strPropFindName & "='" & strPropFindVal & "'", _
-                        strMess)
+                        strProperties)
 
         ' Set up WMI query
         Dim objMgmtSearcher As New ManagementObjectSearcher(objSelectQuery)
@@ -110,19 +110,19 @@ Public Class clsWMI
                 ) As Double
 
         Dim objWMIService, objItem As Object
-        Dim lngrcount As Double
+        Dim dblFreeSpace As Double
 
         Try
 
             objWMIService = GetObject("winmgmts:\\" & strServer & "\root\cimv2")
             objItem = objWMIService.get("win32_logicaldisk='" & strDisk & "'")
 
-            lngrcount = CDbl(objItem.freespace)
+            dblFreeSpace = CDbl(objItem.freespace)
 
         Catch ex As Exception
         End Try
 
-        Return lngrcount
+        Return dblFreeSpace
 
     End Function
 
@@ -133,19 +133,19 @@ Public Class clsWMI
                 ) As Double
 
         Dim objWMIService, objItem As Object
-        Dim lngrcount As Double
+        Dim dblSize As Double
 
         Try
 
             objWMIService = GetObject("winmgmts:\\" & strServer & "\root\cimv2")
             objItem = objWMIService.get("win32_logicaldisk='" & strDisk & "'")
 
-            lngrcount = CDbl(objItem.size)
+            dblSize = CDbl(objItem.size)
 
         Catch ex As Exception
         End Try
 
-        Return lngrcount
+        Return dblSize
 
     End Function
 

@@ -13,7 +13,7 @@ Public Class frmTimedMessage
     End Enum
 
     '====================================================================================
-    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrSecond.Tick
+    Private Sub tmrSecond_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrSecond.Tick
         ' Ticks come every 1000 ms.
         intTimeLeft -= 1
 
