@@ -489,12 +489,12 @@ Partial Public Class frmMain
         'Save the sort ordering instructions
         lstvwResults.Tag = CStr(e.Column) & "|" & IIf(order = SortOrder.Ascending, "A", "D")
 
-        ' Columns without a case keep intType at 0 and sort as strings.
+        ' Columns without a case keep intType at StringCol and sort as strings.
         Select Case e.Column
-            Case 0 : intType = 0 'Sort By String
-            Case 1 : intType = 0 'Sort By String
-            Case 2 : intType = 3 'Sort by Size
-            Case 3 : intType = 1 'Sort By Date
+            Case 0 : intType = clsListViewSorter.SortTypeEnum.StringCol
+            Case 1 : intType = clsListViewSorter.SortTypeEnum.StringCol
+            Case 2 : intType = clsListViewSorter.SortTypeEnum.FileSizeCol
+            Case 3 : intType = clsListViewSorter.SortTypeEnum.DateCol
         End Select
 
         objLVWSort = New clsListViewSorter(e.Column, intType, order)

@@ -270,7 +270,7 @@ Public Class frmOptions
                 Dim myTask As TaskScheduler.Task = mySched.OpenTask(gApp.strTaskname)
                 strUsername = myTask.AccountName
                 bEnabled = (myTask.Flags And TaskScheduler.TaskFlags.Disabled) = 0
-                If myTask.Status = &H41303 Then
+                If myTask.Status = TaskScheduler.TaskStatus.NeverRun Then
                     strStatus = "Never Run ("
                 Else
                     strStatus = myTask.MostRecentRunTime & " (" & myTask.Status.ToString
