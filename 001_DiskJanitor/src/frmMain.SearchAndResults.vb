@@ -114,9 +114,8 @@ Partial Public Class frmMain
     End Sub
 
     Public Sub SearchBegin()
-        Dim bFindInFile, bShowSubDirs As Boolean
-        Dim strDir, strPatterns As String
-        Dim arrPatterns As String()
+        Dim bShowSubDirs As Boolean
+        Dim strDir As String
         Dim diSearchFolder As System.IO.DirectoryInfo
         Dim lvwItem As ListViewItem
         Dim frm As frmTimedMessage
@@ -468,7 +467,6 @@ Partial Public Class frmMain
 #Region "Result sorting"
 
     Private Sub lstvwResults_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lstvwResults.ColumnClick
-        Dim objLVWSort As clsListViewSorter
         Dim order As SortOrder
         Dim strTagInfo() As String
         Dim intType As clsListViewSorter.SortTypeEnum
@@ -497,10 +495,8 @@ Partial Public Class frmMain
             Case 3 : intType = clsListViewSorter.SortTypeEnum.DateCol
         End Select
 
-        objLVWSort = New clsListViewSorter(e.Column, intType, order)
         ' Assigning a sorter sorts the list immediately.
-        lstvwResults.ListViewItemSorter = objLVWSort
-        objLVWSort = Nothing
+        lstvwResults.ListViewItemSorter = New clsListViewSorter(e.Column, intType, order)
 
     End Sub
 
@@ -610,7 +606,6 @@ Partial Public Class frmMain
     Private Sub ctxtmnuResultsItemExplore_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctxtmnuResultsItemExplore.Click
         If lstvwResults.SelectedItems.Count > 0 Then
             Dim intImageIndex As Int32
-            Dim strName As String
             Dim strPath As String
             Dim prs As Process
 
@@ -637,7 +632,6 @@ Partial Public Class frmMain
     Private Sub OpenItem()
         If lstvwResults.SelectedItems.Count > 0 Then
             Dim intImageIndex As Int32
-            Dim strName As String
             Dim strPath As String
             Dim prs As Process
 

@@ -30,7 +30,6 @@ Partial Public Class frmMain
 
         Dim iCol As Integer
         Dim x As Integer
-        Dim vSorter As Object
         Dim vSortOrder As System.Windows.Forms.SortOrder
         Dim vSortType As clsListViewSorter.SortTypeEnum
 
@@ -56,9 +55,7 @@ Partial Public Class frmMain
                 'nevermind
         End Select
 
-        vSorter = New clsListViewSorter(iCol, vSortType, vSortOrder)
-        lstvwResults.ListViewItemSorter = vSorter
-        vSorter = Nothing
+        lstvwResults.ListViewItemSorter = New clsListViewSorter(iCol, vSortType, vSortOrder)
 
         Dim bBailOut As Boolean = False
 
@@ -368,10 +365,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Function FormatFileCount(ByVal dblBytes As Double, ByVal lngFiles As Long) As String
-        Dim strRet As String
         ' "#,##0" groups thousands, so 1234 files shows as "(1,234 files)" after the size text.
-        strRet = clsFileSize.FormatBytes(dblBytes) & " (" & Format(lngFiles, "#,##0") & " files)"
-        Return strRet
+        Return clsFileSize.FormatBytes(dblBytes) & " (" & Format(lngFiles, "#,##0") & " files)"
     End Function
 
     Private Sub pnlSearch_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlSearch.Paint

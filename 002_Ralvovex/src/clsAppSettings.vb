@@ -270,8 +270,7 @@ Public Class clsAppSettings
             
             ' The top-level control is treated as a Form whatever its actual class, because a
             ' derived form's type name is its own class name.
-            If (CObj(ctlThis) Is _
-                CObj(ctlThis.TopLevelControl)) Then
+            If ctlThis Is ctlThis.TopLevelControl Then
                 strControlType = "System.Windows.Forms.Form"
             End If
             
@@ -290,9 +289,9 @@ Public Class clsAppSettings
                     ' indeterminate. Defaults of "true" and "false" are mapped to match, and empty
                     ' means 0.
                     If String.Compare(strDefault, "true", True) = 0 Then
-                        strDefault = CStr(1)
+                        strDefault = "1"
                     ElseIf String.Compare(strDefault, "false", True) = 0 Or strDefault = "" Then
-                        strDefault = CStr(0)
+                        strDefault = "0"
                     End If
                     With DirectCast(ctlThis, CheckBox)
                         strPropertyValue = CStr(.CheckState)
@@ -302,9 +301,9 @@ Public Class clsAppSettings
                 ' on load.
                 Case "System.Windows.Forms.RadioButton"
                     If String.Compare(strDefault, "true", True) = 0 Then
-                        strDefault = CStr(1)
+                        strDefault = "1"
                     ElseIf String.Compare(strDefault, "false", True) = 0 Or strDefault = "" Then
-                        strDefault = CStr(0)
+                        strDefault = "0"
                     End If
                     With DirectCast(ctlThis, RadioButton)
                         strPropertyValue = CStr(.Checked)

@@ -156,8 +156,8 @@ Public Class clsCrypto
         Next
 
         If lngLength >= 2 Then
-            If base64Bytes(lngLength - 1) = 61 And base64Bytes(lngLength - 2) = 61 Then ReDim Preserve fileBytes(CType(UBound(fileBytes) - 2, Long)) Else _
-                If base64Bytes(lngLength - 1) = 61 And base64Bytes(lngLength - 2) <> 61 Then ReDim Preserve fileBytes(CType(UBound(fileBytes) - 1, Long))
+            If base64Bytes(lngLength - 1) = 61 And base64Bytes(lngLength - 2) = 61 Then ReDim Preserve fileBytes(UBound(fileBytes) - 2) Else _
+                If base64Bytes(lngLength - 1) = 61 And base64Bytes(lngLength - 2) <> 61 Then ReDim Preserve fileBytes(UBound(fileBytes) - 1)
         End If
 
         fsFile = IO.File.Open(ToFile, IO.FileMode.Create, IO.FileAccess.Write)

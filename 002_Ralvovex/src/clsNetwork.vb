@@ -110,7 +110,7 @@ Public Class clsNetwork
 
     Public Shared Function sGet_Shares(ByVal server As String) As String()
         Dim lRet As Integer
-        Dim intLoop, intNull As Integer
+        Dim intLoop As Integer
         Dim tmpPtr As IntPtr
         Dim entriesRead, totalEntries, intResume As Integer
         Dim iBuf, retPtr As IntPtr

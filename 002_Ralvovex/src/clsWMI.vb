@@ -79,12 +79,7 @@ Public Class clsWMI
                 Optional ByVal strServer As String = "." _
                 ) As Double
 
-        Dim obj As Object
-
-        obj = _
-                WMIGetProperty(strClass, "Name", strDisk, strProperty, strServer)
-
-        Return Convert.ToDouble(obj)
+        Return Convert.ToDouble(WMIGetProperty(strClass, "Name", strDisk, strProperty, strServer))
 
     End Function
 
@@ -95,12 +90,7 @@ Public Class clsWMI
                 Optional ByVal strServer As String = "." _
                 ) As String
 
-        Dim obj As Object
-
-        obj = _
-                WMIGetProperty(strClass, "Name", strDisk, strProperty, strServer)
-
-        Return Convert.ToString(obj)
+        Return Convert.ToString(WMIGetProperty(strClass, "Name", strDisk, strProperty, strServer))
 
     End Function
 

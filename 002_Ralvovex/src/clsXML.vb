@@ -11,7 +11,6 @@ Public Class clsXML
     '**************************************************************************************
     Public Shared Function NodeToObject(ByVal xmlNode As XmlNode, ByVal xmlnsManager As XmlNamespaceManager, ByVal strID As String, Optional ByVal strType As String = "string") As Object
         Dim xmlNodeMain As XmlNode
-        Dim dtTest As Date
         Dim varValue As String
 
         ' strID is an XPath evaluated relative to xmlNode, with prefixes resolved through
@@ -27,8 +26,7 @@ Public Class clsXML
                     varValue = xmlNodeMain.InnerText
                     ' Text that is not a date returns Nothing, the same as a missing node.
                     If IsDate(varValue) Then
-                        dtTest = CDate(varValue)
-                        NodeToObject = dtTest
+                        NodeToObject = CDate(varValue)
                     End If
                 End If
 
@@ -67,9 +65,7 @@ Public Class clsXML
     Public Shared Function GetFirstElem(ByVal xmlDoc As XmlDocument, ByVal strTag As String, Optional ByVal strOutputType As String = "string") As Object
         Dim xmlNodes As XmlNodeList
         Dim strValue As String
-        Dim dtTest As Date
         Dim lngValue As Long
-        Dim bValue As Boolean
 
         xmlNodes = xmlDoc.GetElementsByTagName(strTag)
         ' Precondition: at least one element named strTag must exist, otherwise xmlNodes(0) is
@@ -85,8 +81,7 @@ Public Class clsXML
 
             Case "date"
                 If IsDate(strValue) Then
-                    dtTest = CDate(strValue)
-                    GetFirstElem = dtTest
+                    GetFirstElem = CDate(strValue)
                 End If
 
             Case "bytes"
@@ -97,8 +92,7 @@ Public Class clsXML
             Case "boolean"
                 ' CBool treats any nonzero number as True, so "2" gives True here but False in
                 ' NodeToObject.
-                bValue = CBool(strValue)
-                GetFirstElem = bValue
+                GetFirstElem = CBool(strValue)
         End Select
     End Function
     '**************************************************************************************
