@@ -936,10 +936,10 @@ Public Class clsUtils
         'convert string to byte array
         arrToBeHashed = objUTF8.GetBytes(strString)
 
-        '4. Compute the hash for this encoded form
+        'Compute the hash for this encoded form
         objSHA1.ComputeHash(arrToBeHashed)
 
-        '5. Save the hashed value 
+        'Save the hashed value 
         arrHash = objSHA1.Hash
 
 
