@@ -363,18 +363,18 @@ Public Class frmOptions
     End Sub
 
     Private Sub btnAuth_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAuth.Click
-        Dim oA As New frmSmtpAuth
-        oA.chkSmtpAuth.Checked = chkSmtpAuth.Checked
-        oA.txtSmtpPassword.Text = txtSmtpPassword.Text
-        oA.txtSmtpUser.Text = txtSmtpUser.Text
+        Dim oAuthFrm As New frmSmtpAuth
+        oAuthFrm.chkSmtpAuth.Checked = chkSmtpAuth.Checked
+        oAuthFrm.txtSmtpPassword.Text = txtSmtpPassword.Text
+        oAuthFrm.txtSmtpUser.Text = txtSmtpUser.Text
 
-        oA.ShowDialog()
+        oAuthFrm.ShowDialog()
         ' The hidden SMTP fields are updated only when the dialog sets bSaveChanges.
-        If oA.bSaveChanges Then
-            chkSmtpAuth.Checked = oA.chkSmtpAuth.Checked
-            txtSmtpPassword.Text = oA.txtSmtpPassword.Text
-            txtSmtpUser.Text = oA.txtSmtpUser.Text
+        If oAuthFrm.bSaveChanges Then
+            chkSmtpAuth.Checked = oAuthFrm.chkSmtpAuth.Checked
+            txtSmtpPassword.Text = oAuthFrm.txtSmtpPassword.Text
+            txtSmtpUser.Text = oAuthFrm.txtSmtpUser.Text
         End If
-        oA.Close() : oA = Nothing
+        oAuthFrm.Close() : oAuthFrm = Nothing
     End Sub
 End Class

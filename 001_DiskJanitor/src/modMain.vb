@@ -69,14 +69,14 @@ Module modMain
         ' The warning is skipped for unattended and non-interactive runs, where nobody could
         ' dismiss it.
         If Environment.UserInteractive = True AndAlso gApp.bAutoGo = False AndAlso IsScheduled() = True Then
-            Dim strAS As String = "DiskJanitor is scheduled in the task manager of this computer." & Environment.NewLine
-            strAS &= "" & Environment.NewLine
-            strAS &= "Any changes made in this session will be applied to the scheduled task as well." & Environment.NewLine
-            strAS &= "See 'Options' to disable the scheduled task." & Environment.NewLine
-            strAS &= "" & Environment.NewLine
-            strAS &= "(The task manager normally runs silently in the background.)" & Environment.NewLine
-            strAS &= "" & Environment.NewLine
-            MessageBox.Show(strAS, "DiskJanitor Scheduled", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Dim strMsg As String = "DiskJanitor is scheduled in the task manager of this computer." & Environment.NewLine
+            strMsg &= "" & Environment.NewLine
+            strMsg &= "Any changes made in this session will be applied to the scheduled task as well." & Environment.NewLine
+            strMsg &= "See 'Options' to disable the scheduled task." & Environment.NewLine
+            strMsg &= "" & Environment.NewLine
+            strMsg &= "(The task manager normally runs silently in the background.)" & Environment.NewLine
+            strMsg &= "" & Environment.NewLine
+            MessageBox.Show(strMsg, "DiskJanitor Scheduled", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
 
         Application.Run(frmMain)

@@ -428,10 +428,10 @@ Public Class clsAppSettings
                                         ' Size is applied only when the value had all three parts,
                                         ' that is, it was saved in Normal state.
                                         If strData.GetLength(0) = 3 Then
-                                            Dim xNewSize As New System.Drawing.Size
-                                            xNewSize.Width = CInt(strData(1))
-                                            xNewSize.Height = CInt(strData(2))
-                                            .Size = xNewSize
+                                            Dim sizeNew As New System.Drawing.Size
+                                            sizeNew.Width = CInt(strData(1))
+                                            sizeNew.Height = CInt(strData(2))
+                                            .Size = sizeNew
                                         End If
                                     End With
                                 Case Else

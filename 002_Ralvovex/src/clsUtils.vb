@@ -180,18 +180,18 @@ Public Class clsUtils
         Const iBORDERPIXELS As Integer = 100
 
 
-        Dim iCurrenTotalColWidth As Integer
+        Dim iCurrentTotalColWidth As Integer
         Dim intNewSize As Integer
 
         'get total width of columns (all but the last)
-        iCurrenTotalColWidth = 0
+        iCurrentTotalColWidth = 0
         If lstThis.Columns.Count <> 0 Then
             For i = 0 To lstThis.Columns.Count - 2
-                iCurrenTotalColWidth += lstThis.Columns(i).Width
+                iCurrentTotalColWidth += lstThis.Columns(i).Width
             Next
 
             'set last col width
-            intNewSize = lstThis.Width - iCurrenTotalColWidth - iBORDERPIXELS
+            intNewSize = lstThis.Width - iCurrentTotalColWidth - iBORDERPIXELS
             If intNewSize > intMinimumLastColSize Then
                 lstThis.Columns(lstThis.Columns.Count - 1).Width = intNewSize
             End If
