@@ -1,3 +1,4 @@
+Imports Microsoft.Win32
 Imports Ralvovex
 
 Public Class OptionsTests
@@ -48,24 +49,48 @@ Public Class OptionsTests
         Assert.That(strAfterYes, Iz.EqualTo("C:\Disk Janitor Files"))
     End Sub
 
-    <Test> Public Sub SettingsScopeUserIsKeptAndPicksTheUserHive()
+    <Test> Public Sub SettingsScopeUserIsKeptAtTheNextStartAndForANewUser()
         FirstStart()
-        WithOptions(NewMainForm, Sub(opt)
-                                     opt.rbSettingsUser.Checked = True
-                                     opt.txtEmailTo.Text = "user@mail.example"
-                                     Click(opt, "Save")
-                                 End Sub)
+        StartProgram(Sub(f)
+                         DirectCast(f, frmMain).mnuToolsOptions.PerformClick()
+                         DirectCast(f, frmMain).mnuFileExit.PerformClick()
+                     End Sub,
+                     Sub(f)
+                         Dim opt As frmOptions = DirectCast(f, frmOptions)
+                         opt.rbSettingsUser.Checked = True
+                         opt.txtEmailTo.Text = "user@mail.example"
+                         Click(opt, "Save")
+                     End Sub)
+        Dim strShown As String = Nothing
 
-        Assert.That(Setting("Machine Settings", clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE), Iz.EqualTo("False"))
+        Dim seen As List(Of String) = StartProgram(Sub(f)
+                                                       Pump(300) ' a first use would show the guide box meanwhile
+                                                       DirectCast(f, frmMain).mnuToolsOptions.PerformClick()
+                                                       DirectCast(f, frmMain).mnuFileExit.PerformClick()
+                                                   End Sub,
+                                                   Sub(f)
+                                                       Dim opt As frmOptions = DirectCast(f, frmOptions)
+                                                       strShown = opt.rbSettingsUser.Checked & " " & opt.rbSettingsMachine.Checked & " " & opt.txtEmailTo.Text
+                                                       Click(opt, "Cancel")
+                                                   End Sub)
+
+        Assert.That(seen.Count, Iz.EqualTo(2), "not a first start: no guide")
+        Assert.That(strShown, Iz.EqualTo("True False user@mail.example"))
         Assert.That(gApp.clsAppSettings.udForceMainKey, Iz.EqualTo(clsRegControl.ForceMainKey.HKEY_CURRENT_USER))
-        Dim bUser As Boolean, strEmailTo As String = Nothing
-        WithOptions(NewMainForm, Sub(opt)
-                                     bUser = opt.rbSettingsUser.Checked And Not opt.rbSettingsMachine.Checked
-                                     strEmailTo = opt.txtEmailTo.Text
-                                     Click(opt, "Cancel")
-                                 End Sub)
-        Assert.That(bUser, Iz.True)
-        Assert.That(strEmailTo, Iz.EqualTo("user@mail.example"), "the options are saved in the user hive that is read next")
+        Assert.That(ControlSetting("frmOptions", "txtEmailTo"), Iz.EqualTo("inform@mail.example"), "the machine's options stay")
+
+        ' Another user, whose own hive is empty, starts on this machine.
+        Registry.CurrentUser.DeleteSubKeyTree(ProductKey)
+        seen = StartProgram(Sub(f)
+                            End Sub,
+                            Sub(f)
+                                Click(f, "OK")
+                                Later(Sub() MainWindow.mnuFileExit.PerformClick())
+                            End Sub)
+
+        Assert.That(seen(1), Does.StartWith("Reference Guide"))
+        Assert.That(Setting("Machine Settings", clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE), Iz.EqualTo("False"))
+        Assert.That(Registry.CurrentUser.OpenSubKey(ProductKey & "\Controls\frmOptions").GetValue("txtEmailTo"), Iz.EqualTo("inform@mail.example"))
     End Sub
 
     <Test> Public Sub SmtpAuthenticationComesBackOnlyOnOK()

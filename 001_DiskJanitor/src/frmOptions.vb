@@ -103,6 +103,8 @@ Public Class frmOptions
         ' of registry fallbacks.
         If gApp.bFirstUse Then
             FormDefaults()
+            ' A first use keeps the scope that this start runs in.
+            rbSettingsMachine.Checked = (gApp.clsAppSettings.udForceMainKey = Ralvovex.clsRegControl.ForceMainKey.HKEY_LOCAL_MACHINE) : rbSettingsUser.Checked = Not rbSettingsMachine.Checked
             FormSave()
             gApp.bFirstUse = False
         Else
@@ -120,7 +122,9 @@ Public Class frmOptions
             gApp.clsAppSettings.udForceMainKey = Ralvovex.clsRegControl.ForceMainKey.HKEY_CURRENT_USER
         End If
 
-        ' Saved once the scope is set, so the next load finds them in the chosen hive.
+        ' Saved once the scope is set, so the next load finds them in the chosen hive, and the
+        ' next start in it is no first use.
+        gApp.clsAppSettings.SettingSave("First Use", "False", Ralvovex.clsRegControl.ForceMainKey.None)
         gApp.clsAppSettings.SaveControl(Me)
         gApp.clsAppSettings.SaveContainedControls(Me)
     End Sub
